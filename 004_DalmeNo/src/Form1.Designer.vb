@@ -1,0 +1,50 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lstDebug = New System.Windows.Forms.ListBox()
+        Me.SuspendLayout()
+        '
+        'lstDebug
+        '
+        Me.lstDebug.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lstDebug.FormattingEnabled = True
+        Me.lstDebug.Location = New System.Drawing.Point(0, 0)
+        Me.lstDebug.Name = "lstDebug"
+        Me.lstDebug.Size = New System.Drawing.Size(284, 251)
+        Me.lstDebug.TabIndex = 0
+        '
+        'Form1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(284, 262)
+        Me.Controls.Add(Me.lstDebug)
+        Me.Name = "Form1"
+        Me.Text = "Sensor Debug"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lstDebug As System.Windows.Forms.ListBox
+
+End Class

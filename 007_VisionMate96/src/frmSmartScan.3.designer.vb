@@ -1,0 +1,62 @@
+Partial Public Class frmSmartScan
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSplitButton1 As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents btnTableCols As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnTableRows As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnTableCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnTableCut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnTableSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnTablePrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnTableSearch As System.Windows.Forms.ToolStripButton
+    Friend WithEvents txtTableSearch As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents dg As System.Windows.Forms.DataGridView
+    Friend WithEvents tabQuality As System.Windows.Forms.TabPage
+    Friend WithEvents dgQuality As System.Windows.Forms.DataGridView
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtLog As System.Windows.Forms.RichTextBox
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnActivityCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnActivityCut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnActivitySave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnActivityPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnActivitySearch As System.Windows.Forms.ToolStripButton
+    Friend WithEvents txtActivitySearch As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents pHide As System.Windows.Forms.Panel
+    Friend WithEvents mnuSnapshot As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents tabUsers As System.Windows.Forms.TabPage
+    Friend WithEvents btnUserPassword As System.Windows.Forms.Button
+    Friend WithEvents btnUserRemove As System.Windows.Forms.Button
+    Friend WithEvents btnUserAdd As System.Windows.Forms.Button
+    Friend WithEvents radUserStandard As System.Windows.Forms.RadioButton
+    Friend WithEvents radUserAdmin As System.Windows.Forms.RadioButton
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cboUser As System.Windows.Forms.ComboBox
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewUserConfig As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCameraConfig As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblUserLevel As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents lblUserID As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents btnUpdateUserLevel As System.Windows.Forms.Button
+    Friend WithEvents mnuHelpContents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents hlpHelp As System.Windows.Forms.HelpProvider
+    Friend WithEvents tabTCPIPLog As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainer6 As System.Windows.Forms.SplitContainer
+    Friend WithEvents lblIPPort As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lblIPAddress As System.Windows.Forms.Label
+
+End Class
