@@ -5,6 +5,7 @@ namespace AxMVVideoSourceControl
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
     using System.Windows.Forms;
+    using AxHost = AxHosting.AxHost;
     
     
     [AxHost.ClsidAttribute("{3b70e928-6ceb-47a7-bb1b-58b506e2b528}")]

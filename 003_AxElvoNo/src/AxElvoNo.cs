@@ -5,6 +5,7 @@ using System.Drawing.Design;
 using System.Windows.Forms;
 using System.Drawing;
 using ElvoNo;
+using AxHost = AxHosting.AxHost;
 namespace AxElvoNo
 {
 	[DesignTimeVisible(true), DefaultEvent("Started"), AxHost.ClsidAttribute("{b0c8c80b-1653-4676-bbaf-31d1459bc7e7}")]
