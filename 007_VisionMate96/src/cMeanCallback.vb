@@ -51,7 +51,7 @@ Public Class cMeanCallback
 
     End Sub
 
-    Public Sub SetAxialNonUniformity(ByVal dNonUniformity As Double)
+    Public Sub SetAxialNonUniformity(ByVal dNonUniformity As Double) Implements SteribarDecoder.ISteribarDecoderCallback.SetAxialNonUniformity
 
     End Sub
 
@@ -71,67 +71,67 @@ Public Class cMeanCallback
     ''' Only the grid position and background contrast are used. The remaining callbacks exist
     ''' because the decoder interfaces require them.
     ''' </summary>
-    Public Sub SetCode(ByVal bstrCode As String) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCode
+    Public Sub SetCode(ByVal bstrCode As String) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCode, SteribarDecoder.ISteribarDecoderCallback.SetCode
 
     End Sub
 
-    Public Sub SetCodeDimension(ByVal iX As Integer, ByVal iY As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeDimension
+    Public Sub SetCodeDimension(ByVal iX As Integer, ByVal iY As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeDimension, SteribarDecoder.ISteribarDecoderCallback.SetCodeDimension
 
     End Sub
 
-    Public Sub SetCodeRectangle(ByVal iX1 As Integer, ByVal iY1 As Integer, ByVal iX2 As Integer, ByVal iY2 As Integer, ByVal iX3 As Integer, ByVal iY3 As Integer, ByVal iX4 As Integer, ByVal iY4 As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeRectangle
+    Public Sub SetCodeRectangle(ByVal iX1 As Integer, ByVal iY1 As Integer, ByVal iX2 As Integer, ByVal iY2 As Integer, ByVal iX3 As Integer, ByVal iY3 As Integer, ByVal iX4 As Integer, ByVal iY4 As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeRectangle, SteribarDecoder.ISteribarDecoderCallback.SetCodeRectangle
 
     End Sub
 
-    Public Sub SetCodeSubType(ByVal iSubType As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeSubType
+    Public Sub SetCodeSubType(ByVal iSubType As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeSubType, SteribarDecoder.ISteribarDecoderCallback.SetCodeSubType
 
     End Sub
 
-    Public Sub SetCodeType(ByVal iType As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeType
+    Public Sub SetCodeType(ByVal iType As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeType, SteribarDecoder.ISteribarDecoderCallback.SetCodeType
 
     End Sub
 
-    Public Sub SetDecodingTime(ByVal iTime As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetDecodingTime
+    Public Sub SetDecodingTime(ByVal iTime As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetDecodingTime, SteribarDecoder.ISteribarDecoderCallback.SetDecodingTime
 
     End Sub
 
-    Public Sub SetGridPosition(ByVal iX As Integer, ByVal iY As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetGridPosition
+    Public Sub SetGridPosition(ByVal iX As Integer, ByVal iY As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetGridPosition, SteribarDecoder.ISteribarDecoderCallback.SetGridPosition
 
     End Sub
 
-    Public Sub SetNumOfCodes(ByVal iFramenumber As Integer, ByVal iNumOfCodes As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetNumOfCodes
+    Public Sub SetNumOfCodes(ByVal iFramenumber As Integer, ByVal iNumOfCodes As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetNumOfCodes, SteribarDecoder.ISteribarDecoderCallback.SetNumOfCodes
 
     End Sub
 
-    Public Sub SetNumOfReedSolomons(ByVal iNumOfReedSolomons As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetNumOfReedSolomons
+    Public Sub SetNumOfReedSolomons(ByVal iNumOfReedSolomons As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetNumOfReedSolomons, SteribarDecoder.ISteribarDecoderCallback.SetNumOfReedSolomons
 
     End Sub
 
-    Public Sub SetPatternQuality(ByVal iQuality As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetPatternQuality
+    Public Sub SetPatternQuality(ByVal iQuality As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetPatternQuality, SteribarDecoder.ISteribarDecoderCallback.SetPatternQuality
 
     End Sub
 
-    Public Sub SetRejectionReason(ByVal iRejectionReason As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetRejectionReason
+    Public Sub SetRejectionReason(ByVal iRejectionReason As Integer) Implements SteribarDecoder.ISteribarDecoderCallback2.SetRejectionReason, SteribarDecoder.ISteribarDecoderCallback.SetRejectionReason
 
     End Sub
 
-    Public Sub SetResult(ByVal bResult As Boolean) Implements SteribarDecoder.ISteribarDecoderCallback2.SetResult
+    Public Sub SetResult(ByVal bResult As Boolean) Implements SteribarDecoder.ISteribarDecoderCallback2.SetResult, SteribarDecoder.ISteribarDecoderCallback.SetResult
 
     End Sub
 
-    Public Sub SetCodeContrast(ByVal dContrast As Double)
+    Public Sub SetCodeContrast(ByVal dContrast As Double) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeContrast
 
     End Sub
 
-    Public Sub SetCodeRegionMean(ByVal dMean As Double)
+    Public Sub SetCodeRegionMean(ByVal dMean As Double) Implements SteribarDecoder.ISteribarDecoderCallback2.SetCodeRegionMean
 
     End Sub
 
-    Public Sub SetEx2Support(ByVal bSupported As Boolean)
+    Public Sub SetEx2Support(ByVal bSupported As Boolean) Implements SteribarDecoder.ISteribarDecoderCallback2.SetEx2Support
 
     End Sub
 
-    Public Sub SetPrintGrowth(ByVal dHorizontal As Double, ByVal dVertical As Double)
+    Public Sub SetPrintGrowth(ByVal dHorizontal As Double, ByVal dVertical As Double) Implements SteribarDecoder.ISteribarDecoderCallback2.SetPrintGrowth
 
     End Sub
 
@@ -140,7 +140,7 @@ Public Class cMeanCallback
     ''' first. Before any position arrives the indices are still -1, which is outside the array.
     ''' Calls are ignored until Initialise runs and after Finished has been raised.
     ''' </summary>
-    Public Sub SetBackgroundContrast(ByVal dContrast As Double)
+    Public Sub SetBackgroundContrast(ByVal dContrast As Double) Implements SteribarDecoder.ISteribarDecoderCallback3.SetBackgroundContrast
         If blFinished = False Then
             aContrast(iPosCol, iPosRow) = dContrast
             ' Completion is detected only by writing the last cell, which is (5, 7) with the 6 x 8

@@ -212,6 +212,33 @@ Public Class cTCPServer
 
     End Sub
 
+    ''' <summary>
+    ''' Server thread entry: listens on the port and address the TCP/IP settings give (loopback,
+    ''' this machine's first IPv4 address, or the user's), then accepts clients until stopped.
+    ''' </summary>
+    Public Sub Main()
+        Try
+            Dim oAddress As IPAddress
+            Select Case oTCPSettings.IPAddressMode
+                Case "Loopback Address"
+                    oAddress = IPAddress.Loopback
+                Case "User Defined Address"
+                    oAddress = IPAddress.Parse(oTCPSettings.UserIP)
+                Case Else
+                    oAddress = GetIPAddress()
+            End Select
+            serverSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            serverSocket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
+            serverSocket.Bind(New IPEndPoint(oAddress, oTCPSettings.PortNumber))
+            serverSocket.Listen(1)
+            oSession = New TCPSession(serverSocket)
+            RaiseEvent ServerStarted(oAddress.ToString, oTCPSettings.PortNumber.ToString)
+            oSession.ProcessThread()
+        Catch ex As Exception
+            System.Diagnostics.Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Date.Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
     Public Sub StopServer()
         Try
             If Not serverSocket Is Nothing Then

@@ -16,7 +16,7 @@ Partial Public Class frmSmartScan
 	Inherits System.Windows.Forms.Form
 
 	Public Delegate Sub ReceiveLibCallback(ByVal message As String)
-	Private Delegate Sub GraphLoadedEventHandler()
+	Public Delegate Sub GraphLoadedEventHandler()
 
 	Private Sub picROI_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picROI.MouseUp
 		Try

@@ -1,4 +1,4 @@
-Public Class frmSplash
+Partial Public Class frmSplash
 
     Dim blRising As Boolean = False
     Public blAbout As Boolean = False

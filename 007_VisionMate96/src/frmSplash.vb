@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Used as the startup main form. Its only content is the designer's logo picture.
 ''' </summary>
-Public Class frmSplash
+Partial Public Class frmSplash
 
 End Class

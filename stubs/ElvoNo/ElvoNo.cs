@@ -1,13 +1,16 @@
 // Stand-in for the camera/video-graph ActiveX control (ElvoNo) that the rack scanner hosts
 // through 003's AxElvoNo wrapper: its interop interfaces, and the control object for its CLSID.
 // The control holds a graph of filters under labels; LoadConfig builds it from a graph file
-// (one filter label a line), raising OnFilterCreatedVB for each filter and
+// (one filter label a line, the source first), raising OnFilterCreatedVB for each filter and
 // OnOutputPinConnectedVB as each is connected to the next; Start, Pause and Stop raise Started,
-// Paused and Stopped. Only the members the program uses.
+// Paused and Stopped. While the graph runs, a worker passes a frame from the source down the
+// filters every quarter second. Only the members the program uses.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Drawing;
 using System.Linq;
+using System.Threading;
 using System.Runtime.InteropServices;
 using AxHosting;
 
@@ -92,7 +95,8 @@ namespace ElvoNo
         private readonly List<_IElvoNoEvents> sinks = new List<_IElvoNoEvents>();
         private readonly List<KeyValuePair<string, object>> filters = new List<KeyValuePair<string, object>>();
         private readonly Dictionary<string, int[]> videoFormats = new Dictionary<string, int[]>();
-        private IMVSC_GRAPH_STATE state = IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED;
+        private volatile IMVSC_GRAPH_STATE state = IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED;
+        private volatile object worker;
 
         public uint BackColor { get; set; }
         public bool Enabled { get; set; }
@@ -138,9 +142,52 @@ namespace ElvoNo
         }
 
         /// <summary>The stand-in filter for a label of the graph file.</summary>
-        protected virtual object CreateFilter(string label)
+        private object CreateFilter(string label)
         {
-            return new object();
+            switch (label)
+            {
+                case "Scanner": return new ABSCameraSource.CameraSource("RACK_CAMERA_IMAGE");
+                case "Reader": return new ABSCameraSource.CameraSource("READER_1D_IMAGE");
+                case "Crop": return new MVCrop.Crop();
+                case "LookUp": return new MVLookUpTable.LookUpTable();
+                case "Grabber": return new MVGrabber.Grabber(() => FrameBefore(label));
+                case "Decoder": return new SteribarDecoder.CSteribarDecoder(false);
+                case "Linear Decoder": return new SteribarDecoder.CSteribarDecoder(true);
+                default: return label.StartsWith("Linear") ? new MVLinFilter.LinFilter() : new object();
+            }
+        }
+
+        /// <summary>A frame from the source, passed down the filters before the one labelled stopAt (all of them for null).</summary>
+        private Bitmap FrameBefore(string stopAt)
+        {
+            var source = filters.Select(f => f.Value).OfType<ABSCameraSource.CameraSource>().FirstOrDefault();
+            Bitmap frame = source == null ? null : source.Capture();
+            foreach (var filter in filters)
+            {
+                if (frame == null || filter.Key == stopAt)
+                    break;
+                var step = filter.Value as IFrameFilter;
+                if (step != null)
+                    frame = step.Process(frame);
+            }
+            return frame;
+        }
+
+        private void Run(object run)
+        {
+            while (state != IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED && run == worker)
+            {
+                try
+                {
+                    if (state == IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_RUNNING)
+                        FrameBefore(null);
+                }
+                catch (Exception e)
+                {
+                    Console.WriteLine(e.Message);
+                }
+                Thread.Sleep(250);
+            }
         }
 
         public void UnloadConfig()
@@ -151,8 +198,14 @@ namespace ElvoNo
 
         public void Start()
         {
+            bool wasStopped = state == IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED;
             state = IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_RUNNING;
             Raise(s => s.Started());
+            if (wasStopped)
+            {
+                worker = new object();
+                new Thread(Run) { IsBackground = true }.Start(worker);
+            }
         }
 
         public void Pause()
@@ -166,6 +219,7 @@ namespace ElvoNo
             if (state == IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED)
                 return;
             state = IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED;
+            worker = null;
             Raise(s => s.Stopped());
         }
 

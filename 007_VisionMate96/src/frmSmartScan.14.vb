@@ -1,0 +1,371 @@
+Imports System.IO
+Imports System.Threading
+Imports VisionMate_96.Module1
+
+Partial Public Class frmSmartScan
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Creates the objects the form works with and wires its Load, FormClosing and GraphLoaded
+    ''' handlers.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+
+        SteribarSensor = New DalmeNo.DalmeNo
+        oCallback = New cCallback
+        oMeanCallback = New cMeanCallback
+        oSoloCallback = New cSingleTubeCallback
+        o1DCallback = New c1DCallback
+        oUsers = New cUsers
+        oODBC = New cODBCConnection
+        o1DConfig = New c1DConfig
+        oCamConfigAbgene96 = New cCameraConfig
+        oCamConfigMatrix96 = New cCameraConfig
+        oCamConfigMatrix96Glass = New cCameraConfig
+        oCamConfigNunc96 = New cCameraConfig
+        oCamConfigOther96 = New cCameraConfig
+        oCamConfigRemp96 = New cCameraConfig
+        oCamConfigAbgene48 = New cCameraConfig
+        oCamConfigMatrix48 = New cCameraConfig
+        oCamConfigNunc48 = New cCameraConfig
+        oCamConfigOther48 = New cCameraConfig
+        oCamConfigRemp48 = New cCameraConfig
+        oCamConfigAbgene24 = New cCameraConfig
+        oCamConfigMatrix24 = New cCameraConfig
+        oCamConfigNunc24 = New cCameraConfig
+        oCamConfigOther24 = New cCameraConfig
+        oCamConfigRemp24 = New cCameraConfig
+        oCamConfigSolo = New cCameraConfig
+        oCSV = New cCSV
+        oVMCSV = New cVMCSV
+        oXL = New cXL
+        oXML = New cXML
+        oCOMPort = New cCOMPort
+        oSingleTube = New cWedgeSingle
+        oUpgradeInfo = New cUpgradeInfo
+        oPerf1 = New System.Diagnostics.PerformanceCounter
+        ReDim LinePen(1)
+
+        AddHandler Me.Load, AddressOf Form1_Load
+        AddHandler Me.FormClosing, AddressOf Form1_FormClosing
+        AddHandler Me.GraphLoaded, AddressOf Me_Loaded
+    End Sub
+
+#Region "Camera graphs"
+
+    ''' <summary>Loads the rack camera's graph (RackScanner.graph beside the program).</summary>
+    Private Function LoadConfig() As Boolean
+        Try
+            Dim graph As ElvoNo.IMVSCFilterGraph2 = CType(mvSmart.GetOcx(), ElvoNo.IMVSCFilterGraph2)
+            graph.LoadConfig(Application.StartupPath & "\RackScanner.graph")
+            LogMessage("Scanner configuration loaded")
+            RaiseEvent GraphLoaded()
+            Return True
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Loads the 1D reader's graph (RackID1D.graph beside the program).</summary>
+    Private Sub LoadConfig1D()
+        Try
+            Dim graph As ElvoNo.IMVSCFilterGraph2 = CType(mv1D.GetOcx(), ElvoNo.IMVSCFilterGraph2)
+            graph.LoadConfig(Application.StartupPath & "\RackID1D.graph")
+            LogMessage("1D Scanner loaded")
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Thread entry: runs the rack graph, on the UI thread that owns the camera control.</summary>
+    Private Sub StartGraph()
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New MethodInvoker(AddressOf StartGraph))
+            Else
+                CType(mvSmart.GetOcx(), ElvoNo.IMVSCFilterGraph2).Start()
+            End If
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Thread entry: stops the rack graph, on the UI thread that owns the camera control.</summary>
+    Private Sub StopGraph()
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New MethodInvoker(AddressOf StopGraph))
+            Else
+                CType(mvSmart.GetOcx(), ElvoNo.IMVSCFilterGraph2).Stop()
+            End If
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Results"
+
+    ''' <summary>
+    ''' After the mean pass, each position without a code becomes No Tube when its measured
+    ''' brightness is below the rack's mean brightness plus the Threshold Addition, and No Read
+    ''' otherwise; the counts follow.
+    ''' </summary>
+    Private Function SortNoTubeNoReads() As Boolean
+        Try
+            Dim dThreshold As Double = 0
+            For Each dValue As Double In aContrast
+                dThreshold += dValue
+            Next
+            dThreshold = dThreshold / aContrast.Length + Val(txtThreshold.Text)
+            iReads = 0
+            iNoReads = 0
+            iNoTubes = 0
+            For iCol As Integer = 0 To aRack.GetUpperBound(0)
+                For iRow As Integer = 0 To aRack.GetUpperBound(1)
+                    If aRack(iCol, iRow) = "Empty" Then
+                    ElseIf Not String.IsNullOrEmpty(aRack(iCol, iRow)) Then
+                        iReads += 1
+                    ElseIf aContrast(iCol, iRow) < dThreshold Then
+                        aRack(iCol, iRow) = txtNoTubeText.Text
+                        iNoTubes += 1
+                    Else
+                        aRack(iCol, iRow) = txtNoReadText.Text
+                        iNoReads += 1
+                    End If
+                Next
+            Next
+            Return True
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+            Return False
+        End Try
+    End Function
+
+#End Region
+
+#Region "Exports"
+
+    ''' <summary>The file exports write on a thread of their own, as their SendRack ends its thread.</summary>
+    Private Sub SaveCSV()
+        With oCSV
+            .RackID = lblRackID.Text
+            .RackData = aRack
+            .UserName = lblUserID.Text
+            Dim oThread As New Thread(AddressOf .SendRack)
+            oThread.Start()
+        End With
+        LogMessage("Rack exported to text file")
+    End Sub
+
+    Private Sub SaveVMCSV()
+        With oVMCSV
+            .RackID = lblRackID.Text
+            .RackData = aRack
+            Dim oThread As New Thread(AddressOf .SendRack)
+            oThread.Start()
+        End With
+        LogMessage("Rack exported to VisionMate file")
+    End Sub
+
+    Private Sub SaveXL()
+        With oXL
+            .RackID = lblRackID.Text
+            .RackData = aRack
+            .UserName = lblUserID.Text
+            .sNoTubeText = txtNoTubeText.Text
+            .sNoReadText = txtNoReadText.Text
+            .ScanExptdTubes = oRackDef.ExpectedTubes.ToString
+            .ScanNumOfReads = iReads.ToString
+            .ScanNoReads = iNoReads.ToString
+            .ScanNoTubes = iNoTubes.ToString
+            .ScanRackType = lblLoadedRack.Text
+            .ScanDecodeTime = lbltickcount.Text
+            Dim oThread As New Thread(AddressOf .SendRack)
+            oThread.Start()
+        End With
+        LogMessage("Rack exported to Excel")
+    End Sub
+
+    Private Sub SaveODBC()
+        oODBC.RackID = lblRackID.Text
+        oODBC.RackData = aRack
+        If oODBC.ConnectToDB() Then
+            oODBC.SendRack()
+            LogMessage("Rack exported to database")
+        End If
+    End Sub
+
+    Private Sub SaveXML()
+        Try
+            oXML.RackID = lblRackID.Text
+            oXML.RackData = aRack
+            LogMessage("Rack exported to " & oXML.SendRack())
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub SaveCOM()
+        Try
+            oCOMPort.RackID = lblRackID.Text
+            oCOMPort.RackData = aRack
+            If oCOMPort.SendRack() Then LogMessage("Rack sent to " & oCOMPort.PortName)
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Settings and users"
+
+    ''' <summary>The reverse of GetSettings: the menus and controls into MainSettings.config.</summary>
+    Private Sub SaveSettings()
+        Try
+            Dim oSettings As New cMainSettings
+            With oSettings
+                .iNumOfFrames = CInt(Val(cboNumFrames.Text))
+                .iRackSize = cboRackSize.SelectedIndex
+                .sRackSize = cboRackSize.Text
+                .blStartMinimized = mnuStartMinimized.Checked
+                .blBeepOnReadComplete = mnuOptionsBeep.Checked
+                .blEnableQCChecks = mnuOptionsQC.Checked
+                .blEnable1DScanner = mnuOptions1D.Checked
+                Dim aMethods() As ToolStripMenuItem = {mnuRackIDBefore, mnuRackIDAfter, mnuRackIDDate, mnuRackIDTCPIP, mnuRackID1D, mnuRackIDFixed}
+                For iMethod As Integer = 0 To aMethods.Length - 1
+                    If aMethods(iMethod).Checked Then .iRackIDMethod = iMethod
+                Next
+                .sRackIDFixed = txtRackIDFixed.Text
+                .blExportText = mnuExportCSV.Checked
+                .blExportVM = mnuExportVMCSV.Checked
+                .blExportXL = mnuExportXL.Checked
+                .blExportCOM = mnuExportCOM.Checked
+                .blExportODBC = mnuExportODBC.Checked
+                .blExportXML = mnuExportXML.Checked
+                .iRackRows = CInt(numRows.Value)
+                .iRackCols = CInt(numCols.Value)
+                Dim aTypes() As RadioButton = {radMatrix, radAbgene, radNunc, radOther, radRemp}
+                For iType As Integer = 0 To aTypes.Length - 1
+                    If aTypes(iType).Checked Then .iRackType = iType
+                Next
+                .blShowWrongOrientation = mnuShowWrongOrientation.Checked
+                .sNoTubeText = txtNoTubeText.Text
+                .sNoReadText = txtNoReadText.Text
+                .blEnableAutoScan = mnuEnableAutoScan.Checked
+                .blEnableAutoOrientation = mnuEnableAutoRackOrientation.Checked
+                .blExportFullRack = chkExportFullRack.Checked
+                .blExportCorrectOrientation = mnuExportCorrectOrientation.Checked
+                .blEnableExpectedTubes = mnuEnableExpectedNoTubes.Checked
+                If radExpected24.Checked Then
+                    .iExpectedTubes = 24
+                ElseIf radExpected48.Checked Then
+                    .iExpectedTubes = 48
+                ElseIf radExpected96.Checked Then
+                    .iExpectedTubes = 96
+                Else
+                    .iExpectedTubes = CInt(Val(txtExpectedVariable.Text))
+                End If
+                .blShowTCPIP = mnuOptionsViewTCPIP.Checked
+                .blEnableTCPIP = mnuExportEnableTCPIP.Checked
+                .blAutoLoginAdmin = mnuLogInAdmin.Checked
+                .blAutoLoginUser = mnuLogInUser.Checked
+                .blA1TopLeft = mnuA1TopLeft.Checked
+                .blEnableRemotingServer = mnuEnableActiveX.Checked
+                .sCurrentArchive = sCurrentArchive
+                .blAutoArchive = mnuAutoArchive.Checked
+                .SaveAppSettings()
+            End With
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Lists the users in cboUser, in the order of oUsers, which the login relies on.</summary>
+    Private Sub updateusers()
+        cboUser.Items.Clear()
+        For iUser As Integer = 0 To oUsers.Count - 1
+            cboUser.Items.Add(oUsers.sUserName(iUser))
+        Next
+    End Sub
+
+    Private Sub mnuViewUserConfig_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewUserConfig.CheckStateChanged
+        If blAdmin = False Then Exit Sub
+        Try
+            If mnuViewUserConfig.Checked = True Then
+                If tabExport.TabPages.IndexOf(tabUsers) = -1 Then
+                    tabExport.TabPages.Add(tabUsers)
+                    LogMessage("Showing User Configuration page")
+                End If
+            Else
+                If tabExport.TabPages.IndexOf(tabUsers) > -1 Then
+                    tabExport.TabPages.Remove(tabUsers)
+                    LogMessage("Closing User Configuration page")
+                End If
+            End If
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Region of interest"
+
+    ''' <summary>The eight sizing handles: the corners and the middle of each side of DragRect.</summary>
+    Private Sub CalcAdornments()
+        Const HANDLE As Single = 6
+        Dim aX() As Single = {DragRect.Left, DragRect.Left + DragRect.Width / 2, DragRect.Right}
+        Dim aY() As Single = {DragRect.Top, DragRect.Top + DragRect.Height / 2, DragRect.Bottom}
+        Dim aHandles As New List(Of RectangleF)
+        For Each y As Single In aY
+            For Each x As Single In aX
+                If x <> aX(1) Or y <> aY(1) Then aHandles.Add(New RectangleF(x - HANDLE / 2, y - HANDLE / 2, HANDLE, HANDLE))
+            Next
+        Next
+        Adornments = aHandles.ToArray
+    End Sub
+
+    ''' <summary>The decoder's cells inside DragRect, as the rack is split for decoding.</summary>
+    Private Sub CalcGrid()
+        Dim iCols As Integer = oRackDef.NumOfColumns
+        Dim iRows As Integer = oRackDef.NumOfRows
+        If oRackDef.Nunc And oRackDef.NumOfCodes = 48 Then
+            iCols = 12
+            iRows = 8
+        End If
+        ReDim Grid(iCols * iRows - 1)
+        For iRow As Integer = 0 To iRows - 1
+            For iCol As Integer = 0 To iCols - 1
+                Grid(iRow * iCols + iCol) = New RectangleF(DragRect.X + iCol * DragRect.Width / iCols, DragRect.Y + iRow * DragRect.Height / iRows, DragRect.Width / iCols, DragRect.Height / iRows)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Saves the camera's current frame into the images folder, numbered by the snapshot counter.</summary>
+    Private Sub TakeSnapshot()
+        Try
+            Dim iSCFG As ElvoNo.IMVSCFilterGraph = CType(mvSmart.GetOcx, ElvoNo.IMVSCFilterGraph)
+            Dim iFilter As MVGrabber.IMVImageCapture = CType(iSCFG.GetFilter("Grabber"), MVGrabber.IMVImageCapture)
+            iFrameCount = Val(iFrameCount) + 1
+            CreateFolder(sImagesFolder)
+            With iFilter
+                .FileFormat = MVGrabber.MVImageCaptureFileFormat.mvBITMAPFORMAT
+                .FixedFileName = "Snapshot" & CInt(iFrameCount).ToString("0000") & "_.bmp"
+                .NameCreationMethod = MVGrabber.MVImageCaptureNameCreationMethod.mvFix
+                .OutputPath = sImagesFolder
+                .ResetImageCounter()
+            End With
+            CType(iFilter, MVGrabber.IMVTrigger).Trigger()
+            LogMessage("Snapshot " & iFrameCount.ToString & " saved")
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+End Class
