@@ -28,16 +28,16 @@ Public Class frmLogin
         sUsername = txtUser.Text
         sPassword = txtPassword.Text
         blCancel = False
-        Hide()
+        DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         blCancel = True
-        Hide()
+        DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub frmLogin_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing the window is a Cancel.
-        If e.CloseReason = CloseReason.UserClosing AndAlso Visible Then blCancel = True
+        If DialogResult = DialogResult.None Then blCancel = True
     End Sub
 End Class

@@ -756,7 +756,7 @@ Partial Public Class frmSmartScan
 
             'remove all tabs except for results for a new login
             tabExport.SuspendLayout()
-            For Each oTab In tabExport.TabPages
+            For Each oTab In tabExport.TabPages.Cast(Of TabPage).ToArray
                 If oTab.Name <> "tabResults" Then tabExport.TabPages.Remove(oTab)
             Next
             tabExport.ResumeLayout()

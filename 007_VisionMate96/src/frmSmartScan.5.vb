@@ -82,7 +82,7 @@ Partial Public Class frmSmartScan
 
             tabExport.SuspendLayout()
 
-            For Each obj As TabPage In tabExport.TabPages
+            For Each obj As TabPage In tabExport.TabPages.Cast(Of TabPage).ToArray
                 If Not obj.Name = "tabResults" Then
                     tabExport.TabPages.Remove(obj)
                 End If
