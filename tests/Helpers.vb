@@ -16,14 +16,26 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Runs the action while a timer answers each message box that opens with the next answer,
-    ''' as a user clicks it; onShown sees each box's text before it is answered. Returns the texts.
+    ''' Runs the action while a timer answers each message box and login that opens with the next
+    ''' answer, as a user clicks it: a button's text, or "user/password" (or "Cancel") for a login.
+    ''' onShown sees each text before it is answered. Returns the texts ("Login" for a login).
     ''' </summary>
     Public Function AnswerDialogs(ByVal action As Action, ByVal answers As String(), Optional ByVal onShown As Action(Of String) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name = "frmLogin" AndAlso f.Visible Then
+                                       texts.Add("Login")
+                                       Dim sLogin() As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), "Cancel").Split("/"c)
+                                       Dim boxes = f.Controls.OfType(Of TextBox).ToArray()
+                                       If sLogin.Length = 2 Then
+                                           boxes(0).Text = sLogin(0)
+                                           boxes(1).Text = sLogin(1)
+                                       End If
+                                       f.Controls.OfType(Of Button).First(Function(b) b.Text = If(sLogin.Length = 2, "OK", "Cancel")).PerformClick()
+                                       Exit For
+                                   End If
                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                                        Dim sText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
                                        texts.Add(sText)
