@@ -5,8 +5,14 @@ Imports VisionMate_96
 ''' <summary>Starting VisionMate96 as a user does, on settings of its own, and looking inside it.</summary>
 Public Module ScannerHelpers
 
-    ''' <summary>New settings folder, no stored users or login files, the sensor board plugged in.</summary>
+    ''' <summary>
+    ''' As a new start of the program: the shared objects new, a new settings folder, no stored
+    ''' users or login files, the sensor board plugged in with the rack the right way round.
+    ''' </summary>
     Public Sub FreshScanner()
+        Module1.oRackDef = New cRack
+        Module1.oStatus = New cStatus
+        Module1.oTCPSettings = New TCPCommands
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Path.GetTempPath(), "vm-" & Guid.NewGuid().ToString("N")))
         For Each sFile As String In {"Users.xml", "AutoLogin.dat", "AutoLoginUser.dat", "GlobalOption.ini"}
             File.Delete(Module1.sApplicationFolder & "\" & sFile)
@@ -31,8 +37,9 @@ Public Module ScannerHelpers
         Pump(100)
     End Sub
 
-    Public Function Find(Of T As Control)(ByVal f As Form, ByVal sName As String) As T
-        Return CType(f.Controls.Find(sName, True)(0), T)
+    ''' <summary>A control or component of the form by its name, also on a tab page that is not shown.</summary>
+    Public Function Find(Of T)(ByVal f As Form, ByVal sName As String) As T
+        Return CType(f.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f, Nothing), T)
     End Function
 
     Public Function Field(ByVal o As Object, ByVal sName As String) As Object

@@ -34,7 +34,9 @@ Public Class SensorBoardTests
         Assert.Equal({"RackPresent True", "RackPresent False"}, events)
         Assert.Equal(0, Pins())
         Assert.True(board.ClosePort())
-        Assert.False(board.OpenPort())
+        ' The program reopens the port after a hardware check has closed it.
+        Assert.True(board.OpenPort())
+        board.ClosePort()
     End Sub
 
     <Fact>

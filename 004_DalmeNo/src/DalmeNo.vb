@@ -185,8 +185,6 @@ Public Class DalmeNo
             ' open handle.
             Lights(False)
             tScan.Enabled = False
-            ' After this, OpenPort fails on the missing timer and returns False.
-            tScan = Nothing
 
             'close device
             FT_Status = FT_Close(FT_Handle)
