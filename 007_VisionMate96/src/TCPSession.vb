@@ -117,9 +117,9 @@ Public Class TCPSession
                         ' 10 bytes decoded.
                         ReDim receiveBuffer(iBytesAvailable)
                         asyncCallbackObj = clientSocket.BeginReceive(receiveBuffer, 0, receiveBuffer.Length, SocketFlags.None, Nothing, Nothing)
-                        ' If the receive has not completed within 50 ms, nothing is appended on
-                        ' this pass.
-                        asyncCallbackReturnValue = asyncCallbackObj.AsyncWaitHandle.WaitOne(50, False)
+                        ' The bytes are already there, so the receive completes; waiting for it
+                        ' keeps a slow completion from losing the command.
+                        asyncCallbackReturnValue = asyncCallbackObj.AsyncWaitHandle.WaitOne()
                         If asyncCallbackReturnValue Then
                             Dim sData As String = System.Text.Encoding.ASCII.GetString(receiveBuffer, 0, receiveBuffer.Length - 1)
                             ' Strips NUL characters from both ends of the decoded text.
