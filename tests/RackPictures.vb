@@ -19,8 +19,6 @@ Public Module RackPictures
     ''' wiped out. A position is "row,col" (zero-based, row 0 = A).
     ''' </summary>
     Public Function PointCameraAtRack(ByVal iRows As Integer, ByVal iCols As Integer, Optional ByVal aEmpty As String() = Nothing, Optional ByVal aDamaged As String() = Nothing) As String
-        Dim sOld As String = Environment.GetEnvironmentVariable("RACK_CAMERA_IMAGE")
-        If sOld IsNot Nothing AndAlso sOld.StartsWith(Path.GetTempPath()) Then File.Delete(sOld)
         Dim sPath As String = Path.Combine(Path.GetTempPath(), "rack-" & Guid.NewGuid().ToString("N") & ".png")
         Dim writer As New BarcodeWriter With {.Format = BarcodeFormat.DATA_MATRIX, .Options = New Common.EncodingOptions With {.Width = 80, .Height = 80, .Margin = 0}}
         Using picture As New Bitmap(RackArea.Right + 18, RackArea.Bottom + 16), g As Graphics = Graphics.FromImage(picture)

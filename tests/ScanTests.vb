@@ -5,36 +5,6 @@ Imports VisionMate_96
 ''' <summary>007 VisionMate96 scanning a rack: camera, decoder, grid and table.</summary>
 Public Class ScanTests
 
-    Private Shared iPort As Integer = 18000 + New Random().Next(1000)
-
-    ''' <summary>Starts the scanner with its TCP/IP server on this machine, as Export > Enable TCP/IP Server does.</summary>
-    Private Function StartWithTCP() As frmSmartScan
-        iPort += 1
-        Module1.oTCPSettings.IPAddressMode = "Loopback Address"
-        Module1.oTCPSettings.PortNumber = iPort
-        Dim f = StartScanner("admin/admin")
-        MenuItem(f, "Set via TCP/IP").PerformClick()
-        MenuItem(f, "Enable TCP/IP Server").PerformClick()
-        PumpUntil(Function() Find(Of Label)(f, "lblIPPort").Text = iPort.ToString)
-        Return f
-    End Function
-
-    ''' <summary>Sends one command and returns the reply.</summary>
-    Private Function Send(ByVal client As TcpClient, ByVal sCommand As String) As String
-        Dim stream = client.GetStream()
-        Dim bytes = Text.Encoding.ASCII.GetBytes(sCommand & vbCr)
-        stream.Write(bytes, 0, bytes.Length)
-        Dim buffer(4095) As Byte
-        Dim sReply As String = ""
-        PumpUntil(Function() client.Available > 0, 5000)
-        Do While client.Available > 0
-            Dim n = stream.Read(buffer, 0, buffer.Length)
-            sReply &= Text.Encoding.ASCII.GetString(buffer, 0, n)
-            Pump(100)
-        Loop
-        Return sReply
-    End Function
-
     Private Function Cell(ByVal f As frmSmartScan, ByVal iRow As Integer, ByVal iCol As Integer) As String
         Return CStr(Find(Of DataGridView)(f, "dg").Rows(iRow).Cells(iCol).Value)
     End Function

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net.Sockets
 Imports System.Reflection
 Imports VisionMate_96
 
@@ -7,7 +8,8 @@ Public Module ScannerHelpers
 
     ''' <summary>
     ''' As a new start of the program: the shared objects new, a new settings folder, no stored
-    ''' users or login files, the sensor board plugged in with the rack the right way round.
+    ''' users or login files, the sensor board plugged in with the rack the right way round, no
+    ''' picture before the camera.
     ''' </summary>
     Public Sub FreshScanner()
         Module1.oRackDef = New cRack
@@ -18,6 +20,9 @@ Public Module ScannerHelpers
             File.Delete(Module1.sApplicationFolder & "\" & sFile)
         Next
         PlugInSensorBoard(4)
+        Dim sPicture As String = Environment.GetEnvironmentVariable("RACK_CAMERA_IMAGE")
+        If sPicture IsNot Nothing AndAlso sPicture.StartsWith(Path.GetTempPath()) Then File.Delete(sPicture)
+        Environment.SetEnvironmentVariable("RACK_CAMERA_IMAGE", Nothing)
     End Sub
 
     ''' <summary>Shows the main window and answers its login (and any message) in turn.</summary>
@@ -52,5 +57,35 @@ Public Module ScannerHelpers
             Pump(20)
         Loop
     End Sub
+
+    Public iPort As Integer = 18000 + New Random().Next(1000)
+
+    ''' <summary>Starts the scanner with its TCP/IP server on this machine, as Export > Enable TCP/IP Server does.</summary>
+    Public Function StartWithTCP() As frmSmartScan
+        iPort += 1
+        Module1.oTCPSettings.IPAddressMode = "Loopback Address"
+        Module1.oTCPSettings.PortNumber = iPort
+        Dim f = StartScanner("admin/admin")
+        MenuItem(f, "Set via TCP/IP").PerformClick()
+        MenuItem(f, "Enable TCP/IP Server").PerformClick()
+        PumpUntil(Function() Find(Of Label)(f, "lblIPPort").Text = iPort.ToString)
+        Return f
+    End Function
+
+    ''' <summary>Sends one command and returns the reply.</summary>
+    Public Function Send(ByVal client As TcpClient, ByVal sCommand As String) As String
+        Dim stream = client.GetStream()
+        Dim bytes = Text.Encoding.ASCII.GetBytes(sCommand & vbCr)
+        stream.Write(bytes, 0, bytes.Length)
+        Dim buffer(4095) As Byte
+        Dim sReply As String = ""
+        PumpUntil(Function() client.Available > 0, 5000)
+        Do While client.Available > 0
+            Dim n = stream.Read(buffer, 0, buffer.Length)
+            sReply &= Text.Encoding.ASCII.GetString(buffer, 0, n)
+            Pump(100)
+        Loop
+        Return sReply
+    End Function
 
 End Module

@@ -199,9 +199,9 @@ Public Class TCPSession
 
                 'vision mate commands
                 '+STARTSCAN allows communication with VisionMate (select an output port using the +SETOUTPUTPORT)
-                If sdt = "HELLO" Then
+                If scommand = "HELLO" Then
                     RaiseEvent GotHello()
-                ElseIf sdt = "hello" Then
+                ElseIf scommand = "hello" Then
                     RaiseEvent GotHello()
                 ElseIf sdt = oTCPSettings.cmdStartScan Then
                     ' The scan handler runs on its own thread so a long scan does not hold up the

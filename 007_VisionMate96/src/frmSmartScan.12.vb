@@ -308,6 +308,7 @@ Partial Public Class frmSmartScan
                     ShowStatus("Loading rack")
                     LoadRack()
                 End If
+                ResetDecoder()
                 StartScan()
             End If
             If blRemotingShutdown Then
@@ -385,8 +386,9 @@ Partial Public Class frmSmartScan
             If Not blFound Then
                 ' Create and register the channels that to be used by the server. This is the easiest
                 ' way to create the channels as it is done without using configuration files.
+                ' The channel takes local requests only; Mono's TCP channel cannot be secured.
                 newchannel = New System.Runtime.Remoting.Channels.Tcp.TcpChannel(props, cliSink, prvSink)
-                System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(newchannel, True)
+                System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(newchannel, False)
 
                 ' Make this object available for remote client activation.
                 System.Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(GetType(VMControl.VMControl), _
@@ -434,7 +436,7 @@ Partial Public Class frmSmartScan
                 ' Create and register the channel that to be used by the client. This is the easiest
                 ' way to create the channel as it is done without using configuration files.
                 newchannel = New System.Runtime.Remoting.Channels.Tcp.TcpChannel(props, cliSink, prvSink)
-                System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(newchannel, True)
+                System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(newchannel, False)
             End If
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)

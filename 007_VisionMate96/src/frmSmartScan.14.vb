@@ -313,6 +313,163 @@ Partial Public Class frmSmartScan
 
 #End Region
 
+#Region "TCP/IP events"
+
+    Private Sub oTCPServer_ClientConnected(ByVal sClientAddress As String) Handles oTCPServer.ClientConnected
+        Try
+            sTCPMessage = "Client connected from " & sClientAddress
+            ShowTCP()
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Replies with the echo of the command followed by sValue.</summary>
+    Private Sub SendTCPReply(ByVal sCommand As String, ByVal sValue As String)
+        Dim sSend As String = String.Empty
+        If oTCPSettings.EchoCommands Then sSend = sCommand
+        oTCPServer.SendData(sSend & sValue)
+    End Sub
+
+    Private Sub oTCPServer_GotChangeDecoderMode(ByVal Mode As Integer) Handles oTCPServer.GotChangeDecoderMode
+        Try
+            sTCPMessage = "Command: Change decoding mode to " & Mode.ToString
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdChangeDecoderMode, String.Empty)
+            ' 1 is single tube mode; any other mode is rack mode.
+            iChangeDecodeMode = Mode
+            SetDecodingMode()
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotChangeProduct(ByVal sManufacturer As String, ByVal iNumRows As Integer, ByVal inumcols As Integer) Handles oTCPServer.GotChangeProduct
+        Try
+            sTCPMessage = "Command: Change product to " & sManufacturer & " " & iNumRows.ToString & " x " & inumcols.ToString
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdChangeProduct, String.Empty)
+            sIPManufacturer = sManufacturer
+            iIPRows = iNumRows
+            iIPCols = inumcols
+            ChangeProductTCP()
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>A (Abgene), M (Matrix), N or G (Nunc), O (Other), then the rows and columns, and the rack loaded.</summary>
+    Private Sub ChangeProductTCP()
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New MethodInvoker(AddressOf ChangeProductTCP))
+            Else
+                Select Case sIPManufacturer
+                    Case "A"
+                        radAbgene.Checked = True
+                    Case "M"
+                        radMatrix.Checked = True
+                    Case "N", "G"
+                        radNunc.Checked = True
+                    Case "O"
+                        radOther.Checked = True
+                End Select
+                numRows.Value = iIPRows
+                numCols.Value = iIPCols
+                NumOfCodesChanged()
+                LoadRack()
+            End If
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotEnableAutoScan(ByVal blEnable As Boolean) Handles oTCPServer.GotEnableAutoScan
+        Try
+            SendTCPReply(oTCPSettings.cmdEnableAutoScan, String.Empty)
+            blIPEnableAutoScan = blEnable
+            EnableAutoScanTCP()
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotEnableExpectedTubes(ByVal blEnable As Boolean) Handles oTCPServer.GotEnableExpectedTubes
+        Try
+            SendTCPReply(oTCPSettings.cmdEnableExpectedTubes, String.Empty)
+            blIPEnableExpTubes = blEnable
+            EnableExpectedTubesTCP()
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotExportData() Handles oTCPServer.GotExportData
+        Try
+            sTCPMessage = "Command: Export Data"
+            ShowTCP()
+            ' timTCP sends the rack's records; SendRack adds the echo itself.
+            blTCPGetData = True
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotGetCurrentProduct() Handles oTCPServer.GotGetCurrentProduct
+        Try
+            sTCPMessage = "Command: Get Current Product"
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdGetCurrentProduct, lblLoadedRack.Text)
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotGetDecodeTime() Handles oTCPServer.GotGetDecodeTime
+        Try
+            sTCPMessage = "Command: Get Decode Time"
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdGetDecodeTime, lbltickcount.Text)
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotGetNoReads() Handles oTCPServer.GotGetNoReads
+        Try
+            sTCPMessage = "Command: Get Number of No Reads"
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdGetNoReads, lblNoReads.Text)
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub oTCPServer_GotGetNoTubes() Handles oTCPServer.GotGetNoTubes
+        Try
+            sTCPMessage = "Command: Get Number of No Tubes"
+            ShowTCP()
+            SendTCPReply(oTCPSettings.cmdGetNoTubes, lblNoTubes.Text)
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>True when the rack is the right way round for the A1 setting.</summary>
+    Private Sub oTCPServer_GotGetOrientation() Handles oTCPServer.GotGetOrientation
+        Try
+            sTCPMessage = "Command: Get Rack Orientation"
+            ShowTCP()
+            Dim blCorrect As Boolean = CBool(SteribarSensor.RackOrientation)
+            If mnuA1BottomRight.Checked Then blCorrect = Not blCorrect
+            SendTCPReply(oTCPSettings.cmdGetRackOrientation, blCorrect.ToString)
+        Catch Ex As Exception
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & Ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
 #Region "Region of interest"
 
     ''' <summary>The eight sizing handles: the corners and the middle of each side of DragRect.</summary>
