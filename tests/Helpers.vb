@@ -16,37 +16,33 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Runs the action while a timer answers each message box and login that opens with the next
-    ''' answer, as a user clicks it: a button's text, or "user/password" (or "Cancel") for a login.
-    ''' onShown sees each text before it is answered. Returns the texts ("Login" for a login).
+    ''' Runs the action while a timer answers each dialog that opens with the next answer, as a
+    ''' user does: a message box gets the button with that text; any other dialog gets the
+    ''' answer's parts (split at "/") typed into its text boxes and its OK clicked, or Cancel for
+    ''' "Cancel". onShown sees each dialog's text (a message box's message, else its title) before
+    ''' it is answered. Returns the texts.
     ''' </summary>
     Public Function AnswerDialogs(ByVal action As Action, ByVal answers As String(), Optional ByVal onShown As Action(Of String) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType().Name = "frmLogin" AndAlso f.Visible Then
-                                       texts.Add("Login")
-                                       Dim sLogin() As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), "Cancel").Split("/"c)
-                                       Dim boxes = f.Controls.OfType(Of TextBox).ToArray()
-                                       If sLogin.Length = 2 Then
-                                           boxes(0).Text = sLogin(0)
-                                           boxes(1).Text = sLogin(1)
-                                       End If
-                                       f.Controls.OfType(Of Button).First(Function(b) b.Text = If(sLogin.Length = 2, "OK", "Cancel")).PerformClick()
-                                       Exit For
-                                   End If
-                                   If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                                       Dim sText As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                                       texts.Add(sText)
-                                       If onShown IsNot Nothing Then onShown(sText)
-                                       Dim sAnswer As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), "OK")
-                                       For Each c As Control In f.Controls
-                                           If TypeOf c Is Button AndAlso c.Text = sAnswer Then CType(c, Button).PerformClick()
-                                       Next
-                                       Exit For
-                                   End If
-                               Next
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(w) w.Visible AndAlso w.Modal)
+                               If f Is Nothing Then Exit Sub
+                               Dim blMessage As Boolean = f.GetType().Name = "MessageBoxForm"
+                               Dim sText As String = If(blMessage, CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)), f.Text)
+                               texts.Add(sText)
+                               If onShown IsNot Nothing Then onShown(sText)
+                               Dim sAnswer As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), If(blMessage, "OK", "Cancel"))
+                               Dim controls = AllControls(f)
+                               If Not blMessage AndAlso sAnswer <> "Cancel" Then
+                                   Dim aParts() As String = sAnswer.Split("/"c)
+                                   Dim boxes = controls.OfType(Of TextBox).ToArray()
+                                   For i As Integer = 0 To aParts.Length - 1
+                                       boxes(i).Text = aParts(i)
+                                   Next
+                                   sAnswer = "OK"
+                               End If
+                               controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sAnswer).PerformClick()
                            End Sub
         t.Start()
         Try
@@ -56,6 +52,15 @@ Public Module Helpers
             t.Dispose()
         End Try
         Return texts
+    End Function
+
+    Private Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim found As New List(Of Control)
+        For Each c As Control In parent.Controls
+            found.Add(c)
+            found.AddRange(AllControls(c))
+        Next
+        Return found
     End Function
 
     ''' <summary>The sensor-board stand-in's state file, made anew for each test that plugs it in.</summary>

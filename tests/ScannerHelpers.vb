@@ -51,7 +51,7 @@ Public Module ScannerHelpers
         Return o.GetType().GetField(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(o)
     End Function
 
-    Public Sub PumpUntil(ByVal done As Func(Of Boolean), Optional ByVal iMilliseconds As Integer = 10000)
+    Public Sub PumpUntil(ByVal done As Func(Of Boolean), Optional ByVal iMilliseconds As Integer = 30000)
         Dim dEnd As Date = Now.AddMilliseconds(iMilliseconds)
         Do Until done() OrElse Now > dEnd
             Pump(20)

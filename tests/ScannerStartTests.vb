@@ -35,7 +35,7 @@ Public Class ScannerStartTests
                                   End Try
                               End Sub, {"admin/wrong", "OK", "nobody/admin", "OK", "Cancel"})
         Pump(200)
-        Assert.Equal({"Login", "Password for user [admin ] is incorrect", "Login", "User [nobody] not found", "Login"}, texts)
+        Assert.Equal({"VisionMate Login", "Password for user [admin ] is incorrect", "VisionMate Login", "User [nobody] not found", "VisionMate Login"}, texts)
         Assert.True(f.IsDisposed)
         ShutDown(f)
     End Sub

@@ -1,5 +1,5 @@
 Imports System.IO
-Imports System.Xml
+Imports System.Xml.Linq
 
 ''' <summary>
 ''' Settings kept as XML, one file per application name (&lt;name&gt;.xml in LocalAppDataPath),
@@ -17,33 +17,45 @@ Public Class CSettings
         Return LocalAppDataPath(False) & "\" & sAppName & ".xml"
     End Function
 
-    Private Function Load(ByVal sAppName As String) As XmlDocument
-        Dim oDoc As New XmlDocument
+    Private Function Load(ByVal sAppName As String) As XDocument
         If File.Exists(FileName(sAppName)) Then
-            oDoc.Load(FileName(sAppName))
-        Else
-            oDoc.AppendChild(oDoc.CreateElement("Settings"))
+            Using reader As Stream = File.OpenRead(FileName(sAppName))
+                Return XDocument.Load(reader)
+            End Using
         End If
-        Return oDoc
+        Return New XDocument(New XElement("Settings"))
+    End Function
+
+    Private Shared Function Child(ByVal oParent As XElement, ByVal sTag As String, ByVal sName As String) As XElement
+        Return oParent.Elements(sTag).FirstOrDefault(Function(x) CStr(x.Attribute("Name")) = sName)
     End Function
 
     Public Sub SaveSetting(ByVal sAppName As String, ByVal sSection As String, ByVal sKey As String, ByVal oValue As Object)
-        Dim oDoc As XmlDocument = Load(sAppName)
-        Dim oSection As XmlElement = CType(oDoc.DocumentElement.SelectSingleNode(sSection), XmlElement)
-        If oSection Is Nothing Then oSection = CType(oDoc.DocumentElement.AppendChild(oDoc.CreateElement(sSection)), XmlElement)
-        Dim oKey As XmlElement = CType(oSection.SelectSingleNode(sKey), XmlElement)
-        If oKey Is Nothing Then oKey = CType(oSection.AppendChild(oDoc.CreateElement(sKey)), XmlElement)
-        oKey.InnerText = If(oValue Is Nothing, String.Empty, oValue.ToString)
+        Dim oDoc As XDocument = Load(sAppName)
+        Dim oSection As XElement = Child(oDoc.Root, "Section", sSection)
+        If oSection Is Nothing Then
+            oSection = New XElement("Section", New XAttribute("Name", sSection))
+            oDoc.Root.Add(oSection)
+        End If
+        Dim oKey As XElement = Child(oSection, "Key", sKey)
+        If oKey Is Nothing Then
+            oKey = New XElement("Key", New XAttribute("Name", sKey))
+            oSection.Add(oKey)
+        End If
+        oKey.Value = If(oValue Is Nothing, String.Empty, oValue.ToString)
         If blCreateFolder Then CreateFolder(LocalAppDataPath(False))
-        oDoc.Save(FileName(sAppName))
+        Using writer As Stream = File.Create(FileName(sAppName))
+            oDoc.Save(writer)
+        End Using
     End Sub
 
     ''' <summary>The stored value converted to the default's type, or the default when the key is missing.</summary>
     Public Function GetSetting(ByVal sAppName As String, ByVal sSection As String, ByVal sKey As String, ByVal oDefault As Object) As Object
-        Dim oKey As XmlNode = Load(sAppName).DocumentElement.SelectSingleNode(sSection & "/" & sKey)
+        Dim oSection As XElement = Child(Load(sAppName).Root, "Section", sSection)
+        Dim oKey As XElement = If(oSection Is Nothing, Nothing, Child(oSection, "Key", sKey))
         If oKey Is Nothing Then Return oDefault
         Try
-            Return Convert.ChangeType(oKey.InnerText, oDefault.GetType)
+            Return Convert.ChangeType(oKey.Value, oDefault.GetType)
         Catch ex As Exception
             Return oDefault
         End Try

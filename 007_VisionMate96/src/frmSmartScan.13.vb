@@ -127,11 +127,13 @@ Partial Public Class frmSmartScan
 
 				blSettingROI = False
 
-				' Image.FromFile keeps the file locked while this bitmap is in use.
-				oImage = CType(Image.FromFile(sConfigFolder(False) & "\ROIImage000001.bmp"), Bitmap)
+				' Read through a stream, so the file is not locked while this bitmap is in use.
+				oImage = New Bitmap(New MemoryStream(File.ReadAllBytes(sConfigFolder(False) & "\ROIImage000001.bmp")))
 				' The saved image is flipped vertically before display, so the region drawn on
 				' it lines up with the camera offsets.
 				oImage.RotateFlip(RotateFlipType.RotateNoneFlipY)
+				frameWidth = oImage.Width
+				frameHeight = oImage.Height
 
 				picROI.Image = oImage
 				picROI.Visible = True
@@ -258,7 +260,7 @@ Partial Public Class frmSmartScan
 
 			' The file's presence is the auto-login flag. Unchecking deletes it.
 			If mnuLogInAdmin.Checked Then
-				If Not oFile.Exists Then oFile.Create()
+				If Not oFile.Exists Then oFile.Create().Close()
 
 			Else
 				If oFile.Exists Then oFile.Delete()
@@ -284,7 +286,7 @@ Partial Public Class frmSmartScan
 			Dim oFile As New FileInfo(sApplicationFolder & "\AutoLoginUser.dat")
 
 			If mnuLogInUser.Checked Then
-				If Not oFile.Exists Then oFile.Create()
+				If Not oFile.Exists Then oFile.Create().Close()
 
 			Else
 				If oFile.Exists Then oFile.Delete()
@@ -527,7 +529,7 @@ Partial Public Class frmSmartScan
 				End If
 			Else
 				If UseGlobal Then
-					oFile.Create()
+					oFile.Create().Close()
 				End If
 			End If
 
@@ -582,7 +584,7 @@ Partial Public Class frmSmartScan
 
 	Private Sub mnuOpenCurrentConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenCurrentConfig.Click
 		Try
-			Process.Start("explorer.exe", sConfigFolder(False))
+			Process.Start("explorer.exe", """" & sConfigFolder(False) & """")
 
 		Catch ex As Exception
 			MessageBox.Show(ex.Message, "Failed to open config folder.", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -591,7 +593,7 @@ Partial Public Class frmSmartScan
 
 	Private Sub mnuOpenProgramData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenProgramData.Click
 		Try
-			Process.Start("explorer.exe", sApplicationFolder)
+			Process.Start("explorer.exe", """" & sApplicationFolder & """")
 		Catch ex As Exception
 			MessageBox.Show(ex.Message, "Failed to open Program data folder.", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		End Try
@@ -599,7 +601,7 @@ Partial Public Class frmSmartScan
 
 	Private Sub mnuOpenTraceFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenTraceFolder.Click
 		Try
-			Process.Start("explorer.exe", sTraceFolder)
+			Process.Start("explorer.exe", """" & sTraceFolder & """")
 		Catch ex As Exception
 			MessageBox.Show(ex.Message, "Failed to open Trace folder.", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		End Try
@@ -609,7 +611,7 @@ Partial Public Class frmSmartScan
 		Try
 			Dim oFI As New System.IO.FileInfo(sTraceFolder & "\Trace.Config")
 
-			If oFI.Exists = False Then oFI.Create()
+			If oFI.Exists = False Then oFI.Create().Close()
 			' FileInfo caches Exists, so without Refresh it would still report False after
 			' Create.
 			oFI.Refresh()

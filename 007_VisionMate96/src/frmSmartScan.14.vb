@@ -47,9 +47,18 @@ Partial Public Class frmSmartScan
         oPerf1 = New System.Diagnostics.PerformanceCounter
         ReDim LinePen(1)
 
-        AddHandler Me.Load, AddressOf Form1_Load
+        AddHandler Me.Load, AddressOf LoadOnce
         AddHandler Me.FormClosing, AddressOf Form1_FormClosing
         AddHandler Me.GraphLoaded, AddressOf Me_Loaded
+    End Sub
+
+    ''' <summary>
+    ''' Form1_Load, once: Mono raises Load again when the window is re-created, as it is when the
+    ''' program starts minimized and leaves the taskbar.
+    ''' </summary>
+    Private Sub LoadOnce(ByVal sender As Object, ByVal e As EventArgs)
+        RemoveHandler Me.Load, AddressOf LoadOnce
+        Form1_Load(sender, e)
     End Sub
 
 #Region "Camera graphs"
@@ -470,20 +479,144 @@ Partial Public Class frmSmartScan
 
 #End Region
 
+#Region "Users"
+
+    Private Sub cboUser_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboUser.SelectedIndexChanged
+        Try
+            If cboUser.SelectedIndex < 0 Then Exit Sub
+            radUserAdmin.Checked = oUsers.blLevel(cboUser.SelectedIndex)
+            radUserStandard.Checked = Not radUserAdmin.Checked
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Adds the user named in the box, with a password asked for and the level chosen.</summary>
+    Private Sub btnUserAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserAdd.Click
+        Try
+            Dim sName As String = cboUser.Text.Trim
+            If sName.Length = 0 OrElse cboUser.FindStringExact(sName) >= 0 Then
+                MessageBox.Show("Type the name of a new user in the box first.", "VisionMate", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            Dim sPassword As String = InputBox("Please enter a password for " & sName, "New User")
+            oUsers.Add(sName, sPassword, radUserAdmin.Checked)
+            oUsers.Save()
+            updateusers()
+            cboUser.SelectedIndex = cboUser.FindStringExact(sName)
+            LogMessage("User " & sName & " added")
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnUserRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserRemove.Click
+        Try
+            Dim iIndex As Integer = cboUser.SelectedIndex
+            If iIndex < 0 Then Exit Sub
+            Dim sName As String = oUsers.sUserName(iIndex)
+            oUsers.Remove(iIndex)
+            oUsers.Save()
+            updateusers()
+            LogMessage("User " & sName & " removed")
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnUserPassword_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUserPassword.Click
+        Try
+            Dim iIndex As Integer = cboUser.SelectedIndex
+            If iIndex < 0 Then Exit Sub
+            oUsers.sPassword(iIndex) = InputBox("Please enter the new password for " & oUsers.sUserName(iIndex), "Change Password")
+            oUsers.Save()
+            LogMessage("Password changed for user " & oUsers.sUserName(iIndex))
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnUpdateUserLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateUserLevel.Click
+        Try
+            Dim iIndex As Integer = cboUser.SelectedIndex
+            If iIndex < 0 Then Exit Sub
+            oUsers.blLevel(iIndex) = radUserAdmin.Checked
+            oUsers.Save()
+            LogMessage("Level changed for user " & oUsers.sUserName(iIndex))
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Snapshot, help"
+
+    Private Sub mnuSnapshot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSnapshot.Click
+        TakeSnapshot()
+    End Sub
+
+    Private Sub mnuHelpContents_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpContents.Click
+        Help.ShowHelp(Me, hlpHelp.HelpNamespace)
+    End Sub
+
+    ''' <summary>The splash in its About mode: it stays until clicked and creates no main window.</summary>
+    Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
+        Dim fAbout As New frmSplash
+        fAbout.blAbout = True
+        fAbout.Show()
+    End Sub
+
+#End Region
+
 #Region "Region of interest"
 
-    ''' <summary>The eight sizing handles: the corners and the middle of each side of DragRect.</summary>
+    ''' <summary>Over a handle it sizes the rectangle, inside it moves it.</summary>
+    Private Sub picROI_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picROI.MouseDown
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        RectResizing = ActiveAdornment <> -1
+        RectDragging = Not RectResizing And MouseInRect
+        MousePos = e.Location
+    End Sub
+
+    Private Sub picROI_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picROI.MouseMove
+        Try
+            Dim dx As Single = e.X - MousePos.X
+            Dim dy As Single = e.Y - MousePos.Y
+            MousePos = e.Location
+            If RectDragging Then
+                DragRect.Offset(dx, dy)
+            ElseIf RectResizing Then
+                ' Handles run clockwise from the top left corner, as SetAdornmentCursor has them.
+                Dim l As Single = DragRect.Left, t As Single = DragRect.Top, r As Single = DragRect.Right, b As Single = DragRect.Bottom
+                If ActiveAdornment = 0 Or ActiveAdornment = 6 Or ActiveAdornment = 7 Then l += dx
+                If ActiveAdornment >= 2 And ActiveAdornment <= 4 Then r += dx
+                If ActiveAdornment <= 2 Then t += dy
+                If ActiveAdornment >= 4 And ActiveAdornment <= 6 Then b += dy
+                If r > l And b > t Then DragRect = RectangleF.FromLTRB(l, t, r, b)
+            Else
+                MouseInRect = DragRect.Contains(e.X, e.Y)
+                ActiveAdornment = -1
+                If Adornments IsNot Nothing Then ActiveAdornment = Array.FindIndex(Adornments, Function(a) a.Contains(e.X, e.Y))
+                SetAdornmentCursor()
+                picROI.Invalidate()
+                Exit Sub
+            End If
+            CalcAdornments()
+            CalcGrid()
+            picROI.Invalidate()
+        Catch ex As Exception
+            Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The eight sizing handles, clockwise from the top left corner of DragRect.</summary>
     Private Sub CalcAdornments()
         Const HANDLE As Single = 6
-        Dim aX() As Single = {DragRect.Left, DragRect.Left + DragRect.Width / 2, DragRect.Right}
-        Dim aY() As Single = {DragRect.Top, DragRect.Top + DragRect.Height / 2, DragRect.Bottom}
-        Dim aHandles As New List(Of RectangleF)
-        For Each y As Single In aY
-            For Each x As Single In aX
-                If x <> aX(1) Or y <> aY(1) Then aHandles.Add(New RectangleF(x - HANDLE / 2, y - HANDLE / 2, HANDLE, HANDLE))
-            Next
-        Next
-        Adornments = aHandles.ToArray
+        Dim l As Single = DragRect.Left, t As Single = DragRect.Top, r As Single = DragRect.Right, b As Single = DragRect.Bottom
+        Dim cx As Single = l + DragRect.Width / 2, cy As Single = t + DragRect.Height / 2
+        Dim aPoints() As PointF = {New PointF(l, t), New PointF(cx, t), New PointF(r, t), New PointF(r, cy), New PointF(r, b), New PointF(cx, b), New PointF(l, b), New PointF(l, cy)}
+        Adornments = aPoints.Select(Function(p) New RectangleF(p.X - HANDLE / 2, p.Y - HANDLE / 2, HANDLE, HANDLE)).ToArray
     End Sub
 
     ''' <summary>The decoder's cells inside DragRect, as the rack is split for decoding.</summary>

@@ -178,7 +178,7 @@ namespace SteribarDecoder
                 DecodeLinear(frame, target as ISteribarDecoderCallback2);
             else if (target is ISteribarDecoderCallback3)
                 MeasureGrid(frame, (ISteribarDecoderCallback3)target);
-            else if (DecodeCodeGrid)
+            else if (DecodeCodeGrid && target is ISteribarDecoderCallback2)
                 DecodeGrid(frame, (ISteribarDecoderCallback2)target);
             else
                 DecodeSingle(frame, (ISteribarDecoderCallback)target);

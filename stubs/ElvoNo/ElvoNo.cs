@@ -167,8 +167,12 @@ namespace ElvoNo
                 if (frame == null || filter.Key == stopAt)
                     break;
                 var step = filter.Value as IFrameFilter;
-                if (step != null)
-                    frame = step.Process(frame);
+                if (step == null)
+                    continue;
+                Bitmap next = step.Process(frame);
+                if (next != frame)
+                    frame.Dispose();
+                frame = next;
             }
             return frame;
         }
@@ -180,7 +184,7 @@ namespace ElvoNo
                 try
                 {
                     if (state == IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_RUNNING)
-                        FrameBefore(null);
+                        using (FrameBefore(null)) { }
                 }
                 catch (Exception e)
                 {

@@ -38,14 +38,24 @@ namespace ABSCameraSource
         public int VerticalFlip { get; set; }
         public int HorizontalFlip { get; set; }
 
-        /// <summary>The current frame, or null while no picture is there.</summary>
+        private string loadedPath;
+        private DateTime loadedTime;
+        private Bitmap loaded;
+
+        /// <summary>The current frame, or null while no picture is there. The picture is read again when its file changes.</summary>
         public Bitmap Capture()
         {
             string path = Environment.GetEnvironmentVariable(pictureVariable);
             if (string.IsNullOrEmpty(path) || !File.Exists(path))
                 return null;
-            using (Image picture = Image.FromFile(path))
-                return new Bitmap(picture);
+            if (path != loadedPath || File.GetLastWriteTimeUtc(path) != loadedTime)
+            {
+                using (Image picture = Image.FromFile(path))
+                    loaded = new Bitmap(picture);
+                loadedPath = path;
+                loadedTime = File.GetLastWriteTimeUtc(path);
+            }
+            return loaded.Clone(new Rectangle(Point.Empty, loaded.Size), PixelFormat.Format24bppRgb);
         }
     }
 }
@@ -217,10 +227,16 @@ namespace MVGrabber
 
         public void Trigger()
         {
-            Bitmap frame = currentFrame();
-            if (frame == null)
-                return;
+            using (Bitmap frame = currentFrame())
+                if (frame != null)
+                    Save(frame);
+        }
+
+        private void Save(Bitmap frame)
+        {
             counter++;
+            // Stored bottom-up, as the camera's frames are; the program turns the picture back.
+            frame.RotateFlip(RotateFlipType.RotateNoneFlipY);
             string name = Path.GetFileNameWithoutExtension(FixedFileName) + counter.ToString("000000") + Path.GetExtension(FixedFileName);
             frame.Save(Path.Combine(OutputPath.Replace('\\', Path.DirectorySeparatorChar), name), ImageFormat.Bmp);
         }
