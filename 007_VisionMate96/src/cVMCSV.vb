@@ -269,7 +269,7 @@ Inherits StringConverter
                     Next
                     ' Drops the trailing delimiter, so 12 columns give 12 codes and 11 delimiters.
                     sData = sData.Remove(sData.Length - 1, 1)
-                    If sRackData(tu, iRows - tv) <> "Empty" Then writer.WriteLine(sData)
+                    If sRackData(iColumns, iRows - tv) <> "Empty" Then writer.WriteLine(sData)
                 Next
             End If
             writer.Close()
