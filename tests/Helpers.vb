@@ -18,7 +18,8 @@ Public Module Helpers
     ''' <summary>
     ''' Runs the action while a timer answers each dialog that opens with the next answer, as a
     ''' user does: a message box gets the button with that text; any other dialog gets the
-    ''' answer's parts (split at "/") typed into its text boxes and its OK clicked, or Cancel for
+    ''' answer's parts (split at "/"; a path starting with "/" into a file dialog's name box) typed
+    ''' into its text boxes and its OK (its accept button) clicked, or Cancel for
     ''' "Cancel". onShown sees each dialog's text (a message box's message, else its title) before
     ''' it is answered. Returns the texts.
     ''' </summary>
@@ -37,9 +38,18 @@ Public Module Helpers
                                If Not blMessage AndAlso sAnswer <> "Cancel" Then
                                    Dim aParts() As String = sAnswer.Split("/"c)
                                    Dim boxes = controls.OfType(Of TextBox).ToArray()
-                                   For i As Integer = 0 To aParts.Length - 1
-                                       boxes(i).Text = aParts(i)
-                                   Next
+                                   If sAnswer.StartsWith("/") Then
+                                       ' A file dialog: the path goes into its file name box.
+                                       controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sAnswer
+                                   ElseIf sAnswer <> "OK" Then
+                                       For i As Integer = 0 To aParts.Length - 1
+                                           boxes(i).Text = aParts(i)
+                                       Next
+                                   End If
+                                   If f.AcceptButton IsNot Nothing Then
+                                       f.AcceptButton.PerformClick()
+                                       Exit Sub
+                                   End If
                                    sAnswer = "OK"
                                End If
                                controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sAnswer).PerformClick()

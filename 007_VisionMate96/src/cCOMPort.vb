@@ -16,6 +16,8 @@ Public Class cCOMPort
     Private blSendLocations As Boolean = True
     Private sRackID As String = String.Empty
     Private sRackData(,) As String
+    ''' <summary>The device written as a plain stream, where it is a terminal without modem lines (a pseudo-terminal).</summary>
+    Private oDevice As IO.Stream
 
     <Category("Port"), Description("Name of the serial port, e.g. COM1 (or /dev/ttyS0)")> Public Property PortName() As String
         Get
@@ -95,13 +97,18 @@ Public Class cCOMPort
 
     Public Function OpenPort() As Boolean
         Try
-            If oPort.IsOpen Then Return True
+            If oPort.IsOpen OrElse oDevice IsNot Nothing Then Return True
             oPort.PortName = sPortName
             oPort.BaudRate = iBaudRate
             oPort.Parity = CType([Enum].Parse(GetType(Parity), sParity), Parity)
             oPort.DataBits = iDataBits
             oPort.StopBits = CType([Enum].Parse(GetType(StopBits), sStopBits), StopBits)
-            oPort.Open()
+            Try
+                oPort.Open()
+            Catch ex As IO.IOException When IO.File.Exists(sPortName)
+                ' Mono's SerialPort sets the DTR and RTS lines, which a pseudo-terminal refuses.
+                oDevice = New IO.FileStream(sPortName, IO.FileMode.Open, IO.FileAccess.Write)
+            End Try
             Return True
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
@@ -111,6 +118,8 @@ Public Class cCOMPort
 
     Public Sub ClosePort()
         If oPort.IsOpen Then oPort.Close()
+        If oDevice IsNot Nothing Then oDevice.Close()
+        oDevice = Nothing
     End Sub
 
     ''' <summary>Writes the rack, opening the port first if it is closed.</summary>
@@ -122,10 +131,16 @@ Public Class cCOMPort
                 Dim sCode As String = sRackData(iCol, iMaxRow - iRow)
                 If sCode <> "Empty" Then
                     If blSendLocations Then sCode = Chr(65 + iRow) & (iCol + 1).ToString("00") & sDelimiter & sCode
-                    oPort.Write(sCode & vbCrLf)
+                    If oDevice Is Nothing Then
+                        oPort.Write(sCode & vbCrLf)
+                    Else
+                        Dim aBytes() As Byte = Text.Encoding.ASCII.GetBytes(sCode & vbCrLf)
+                        oDevice.Write(aBytes, 0, aBytes.Length)
+                    End If
                 End If
             Next
         Next
+        If oDevice IsNot Nothing Then oDevice.Flush()
         Return True
     End Function
 End Class

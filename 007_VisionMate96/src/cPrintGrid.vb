@@ -352,6 +352,15 @@ Public Class cPrintGrid
     Public WriteOnly Property Dg() As DataGridView
         Set(ByVal data_grid_view As DataGridView)
             oDG = data_grid_view
+            ' Mono leaves the grid's default cell styles without the font and colour that printing reads.
+            Dim oStyles As New List(Of DataGridViewCellStyle) From {oDG.DefaultCellStyle, oDG.ColumnHeadersDefaultCellStyle, oDG.RowHeadersDefaultCellStyle}
+            For Each oCol As DataGridViewColumn In oDG.Columns
+                oStyles.Add(oCol.DefaultCellStyle)
+            Next
+            For Each oStyle As DataGridViewCellStyle In oStyles
+                If oStyle.Font Is Nothing Then oStyle.Font = oDG.Font
+                If oStyle.ForeColor.IsEmpty Then oStyle.ForeColor = oDG.ForeColor
+            Next
         End Set
     End Property
 
