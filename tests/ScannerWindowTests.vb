@@ -18,6 +18,10 @@ Public Class ScannerWindowTests
         Find(Of RadioButton)(f, "radUserStandard").Checked = True
         Assert.Equal({"New User"}, AnswerDialogs(Sub() Find(Of Button)(f, "btnUserAdd").PerformClick(), {"secret"}))
         Assert.Equal({"admin", "bob"}, users.Items.Cast(Of String))
+        ' Log out with the focus still on the Users tab, which the log out removes; in as bob.
+        users.Focus()
+        AnswerDialogs(Sub() MenuItem(f, "Log Out").PerformClick(), {"bob/secret"})
+        Assert.Equal("bob", Find(Of Label)(f, "lblUserID").Text)
         ShutDown(f)
 
         f = StartScanner("bob/secret")

@@ -50,6 +50,15 @@ Partial Public Class frmSmartScan
         AddHandler Me.Load, AddressOf LoadOnce
         AddHandler Me.FormClosing, AddressOf Form1_FormClosing
         AddHandler Me.GraphLoaded, AddressOf Me_Loaded
+        ' Mono fails to remove a tab page that holds the focus (it moves the focus through the tab
+        ' control, which still counts the removed page): the page's focus is dropped first.
+        Dim oActive = GetType(ContainerControl).GetField("active_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each oTabs As TabControl In {tabExport, TabControl1}
+            Dim oContainer As ContainerControl = CType(oTabs.GetContainerControl(), ContainerControl)
+            For Each oPage As TabPage In oTabs.TabPages
+                AddHandler oPage.ParentChanged, Sub(sender, e) If oActive IsNot Nothing AndAlso oPage.Parent Is Nothing AndAlso oPage.Contains(oContainer.ActiveControl) Then oActive.SetValue(oContainer, Nothing)
+            Next
+        Next
     End Sub
 
     ''' <summary>
