@@ -156,16 +156,20 @@ Public Class ExportTests
             PumpUntil(Function() File.Exists(sLink & "B"), 5000)
             Dim received As New Text.StringBuilder
             Dim reader As New Threading.Thread(Sub()
-                                                   Using line = New FileStream(sLink & "B", FileMode.Open, FileAccess.Read)
-                                                       Dim buffer(4095) As Byte
-                                                       Do
-                                                           Dim n = line.Read(buffer, 0, buffer.Length)
-                                                           If n = 0 Then Exit Do
-                                                           SyncLock received
-                                                               received.Append(Text.Encoding.ASCII.GetString(buffer, 0, n))
-                                                           End SyncLock
-                                                       Loop
-                                                   End Using
+                                                   Try
+                                                       Using line = New FileStream(sLink & "B", FileMode.Open, FileAccess.Read)
+                                                           Dim buffer(4095) As Byte
+                                                           Do
+                                                               Dim n = line.Read(buffer, 0, buffer.Length)
+                                                               If n = 0 Then Exit Do
+                                                               SyncLock received
+                                                                   received.Append(Text.Encoding.ASCII.GetString(buffer, 0, n))
+                                                               End SyncLock
+                                                           Loop
+                                                       End Using
+                                                   Catch ex As IOException
+                                                       ' The line is gone when socat ends.
+                                                   End Try
                                                End Sub) With {.IsBackground = True}
             reader.Start()
             Dim f = ScanAndExport(Sub(w) CType(Field(w, "oCOMPort"), cCOMPort).PortName = sLink & "A", "COM Port")
@@ -208,8 +212,9 @@ Public Class ExportTests
     <Fact>
     Public Sub TheGridTableAndActivityLogArePrinted()
         Dim f = ScanAndExport(Sub(w) Return)
-        ' The grid's cell texts are left out: libgdiplus draws no text into a cell-sized rectangle on a printer page.
-        Assert.Contains("Rack ID RACK-X", Printed(Sub() MenuItem(f, "Print Results").PerformClick(), "OK"))
+        Dim sGrid = Printed(Sub() MenuItem(f, "Print Results").PerformClick(), "OK")
+        Assert.Contains("Rack ID RACK-X", sGrid)
+        Assert.Contains("A   No Tube TUBE-", sGrid)
         Assert.Contains(TubeCode(1, 0), Printed(Sub() Find(Of ToolStripButton)(f, "btnTablePrint").PerformClick()))
         Assert.Contains("Scan Started", Printed(Sub() Find(Of ToolStripButton)(f, "btnActivityPrint").PerformClick()))
         ShutDown(f)

@@ -98,6 +98,8 @@ Public Class cPrintGrid
         oStringFormat.Alignment = StringAlignment.Near
         oStringFormat.LineAlignment = StringAlignment.Center
         oStringFormat.Trimming = StringTrimming.EllipsisCharacter
+        ' libgdiplus clips text on a printer page to a rectangle in the wrong units, leaving the cells empty.
+        oStringFormat.FormatFlags = StringFormatFlags.NoClip
 
         'text formatting options for combobox
         oStringFormatComboBox = New StringFormat
