@@ -86,7 +86,12 @@ namespace AxHosting
         protected override void Dispose(bool disposing)
         {
             if (disposing && instance != null)
+            {
                 DetachSink();
+                var control = instance as IDisposable;
+                if (control != null)
+                    control.Dispose();
+            }
             base.Dispose(disposing);
         }
 

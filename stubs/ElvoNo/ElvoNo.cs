@@ -90,7 +90,7 @@ namespace ElvoNo
 
     [Guid("b0c8c80b-1653-4676-bbaf-31d1459bc7e7")]
     [ClassInterface(ClassInterfaceType.None)]
-    public class ElvoNoClass : IElvoNo, IMVSCFilterGraph, IMVSCFilterGraph2, IMVSCSetupVideoStream, IEventSource
+    public class ElvoNoClass : IElvoNo, IMVSCFilterGraph, IMVSCFilterGraph2, IMVSCSetupVideoStream, IEventSource, IDisposable
     {
         private readonly List<_IElvoNoEvents> sinks = new List<_IElvoNoEvents>();
         private readonly List<KeyValuePair<string, object>> filters = new List<KeyValuePair<string, object>>();
@@ -225,6 +225,12 @@ namespace ElvoNo
             state = IMVSC_GRAPH_STATE.IMVSC_GRAPH_STATE_STOPPED;
             worker = null;
             Raise(s => s.Stopped());
+        }
+
+        /// <summary>The hosting control is gone: its graph stops, as a released control's does.</summary>
+        public void Dispose()
+        {
+            Stop();
         }
 
         public IMVSC_GRAPH_STATE State { get { return state; } }
