@@ -36,12 +36,12 @@ Public Module Helpers
                                Dim sAnswer As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), If(blMessage, "OK", "Cancel"))
                                Dim controls = AllControls(f)
                                If Not blMessage AndAlso sAnswer <> "Cancel" Then
-                                   Dim aParts() As String = sAnswer.Split("/"c)
-                                   Dim boxes = controls.OfType(Of TextBox).ToArray()
                                    If sAnswer.StartsWith("/") Then
                                        ' A file dialog: the path goes into its file name box.
                                        controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sAnswer
                                    ElseIf sAnswer <> "OK" Then
+                                       Dim aParts() As String = sAnswer.Split("/"c)
+                                       Dim boxes = controls.OfType(Of TextBox).ToArray()
                                        For i As Integer = 0 To aParts.Length - 1
                                            boxes(i).Text = aParts(i)
                                        Next

@@ -16,8 +16,8 @@ Public Class cCOMPort
     Private blSendLocations As Boolean = True
     Private sRackID As String = String.Empty
     Private sRackData(,) As String
-    ''' <summary>The device written as a plain stream, where it is a terminal without modem lines (a pseudo-terminal).</summary>
-    Private oDevice As IO.Stream
+    ''' <summary>The open port's stream; a plain device stream where the port is a terminal without modem lines (a pseudo-terminal).</summary>
+    Private oStream As IO.Stream
 
     <Category("Port"), Description("Name of the serial port, e.g. COM1 (or /dev/ttyS0)")> Public Property PortName() As String
         Get
@@ -97,7 +97,7 @@ Public Class cCOMPort
 
     Public Function OpenPort() As Boolean
         Try
-            If oPort.IsOpen OrElse oDevice IsNot Nothing Then Return True
+            If oStream IsNot Nothing Then Return True
             oPort.PortName = sPortName
             oPort.BaudRate = iBaudRate
             oPort.Parity = CType([Enum].Parse(GetType(Parity), sParity), Parity)
@@ -105,9 +105,10 @@ Public Class cCOMPort
             oPort.StopBits = CType([Enum].Parse(GetType(StopBits), sStopBits), StopBits)
             Try
                 oPort.Open()
+                oStream = oPort.BaseStream
             Catch ex As IO.IOException When IO.File.Exists(sPortName)
                 ' Mono's SerialPort sets the DTR and RTS lines, which a pseudo-terminal refuses.
-                oDevice = New IO.FileStream(sPortName, IO.FileMode.Open, IO.FileAccess.Write)
+                oStream = New IO.FileStream(sPortName, IO.FileMode.Open, IO.FileAccess.Write)
             End Try
             Return True
         Catch ex As Exception
@@ -117,9 +118,12 @@ Public Class cCOMPort
     End Function
 
     Public Sub ClosePort()
-        If oPort.IsOpen Then oPort.Close()
-        If oDevice IsNot Nothing Then oDevice.Close()
-        oDevice = Nothing
+        If oPort.IsOpen Then
+            oPort.Close()
+        ElseIf oStream IsNot Nothing Then
+            oStream.Close()
+        End If
+        oStream = Nothing
     End Sub
 
     ''' <summary>Writes the rack, opening the port first if it is closed.</summary>
@@ -131,16 +135,12 @@ Public Class cCOMPort
                 Dim sCode As String = sRackData(iCol, iMaxRow - iRow)
                 If sCode <> "Empty" Then
                     If blSendLocations Then sCode = Chr(65 + iRow) & (iCol + 1).ToString("00") & sDelimiter & sCode
-                    If oDevice Is Nothing Then
-                        oPort.Write(sCode & vbCrLf)
-                    Else
-                        Dim aBytes() As Byte = Text.Encoding.ASCII.GetBytes(sCode & vbCrLf)
-                        oDevice.Write(aBytes, 0, aBytes.Length)
-                    End If
+                    Dim aBytes() As Byte = Text.Encoding.ASCII.GetBytes(sCode & vbCrLf)
+                    oStream.Write(aBytes, 0, aBytes.Length)
                 End If
             Next
         Next
-        If oDevice IsNot Nothing Then oDevice.Flush()
+        oStream.Flush()
         Return True
     End Function
 End Class
