@@ -214,9 +214,13 @@ Public Class ExportTests
         Dim f = ScanAndExport(Sub(w) Return)
         Dim sGrid = Printed(Sub() MenuItem(f, "Print Results").PerformClick(), "OK")
         Assert.Contains("Rack ID RACK-X", sGrid)
-        Assert.Contains("A   No Tube TUBE-", sGrid)
-        Assert.Contains(TubeCode(1, 0), Printed(Sub() Find(Of ToolStripButton)(f, "btnTablePrint").PerformClick()))
-        Assert.Contains("Scan Started", Printed(Sub() Find(Of ToolStripButton)(f, "btnActivityPrint").PerformClick()))
+        Assert.Matches("(?m)^ *1 +2 +3 +4 +5 +6 +7 +8 +9 +10 +11 +12 *$", sGrid)
+        Assert.Matches("A +No Tube +" & TubeCode(0, 1) & ".* " & TubeCode(0, 11), sGrid)
+        Assert.Matches("H +" & TubeCode(7, 0) & ".* " & TubeCode(7, 11), sGrid)
+        ' The table runs over two pages, each holding its whole text.
+        Dim sTable = Printed(Sub() Find(Of ToolStripButton)(f, "btnTablePrint").PerformClick())
+        Assert.All(Enumerable.Range(1, 95), Sub(i) Assert.Contains(TubeCode(i \ 12, i Mod 12), sTable))
+        Assert.Contains("1 no tubes; 96 expected reads", Printed(Sub() Find(Of ToolStripButton)(f, "btnActivityPrint").PerformClick()))
         ShutDown(f)
     End Sub
 

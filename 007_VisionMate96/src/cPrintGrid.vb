@@ -98,8 +98,6 @@ Public Class cPrintGrid
         oStringFormat.Alignment = StringAlignment.Near
         oStringFormat.LineAlignment = StringAlignment.Center
         oStringFormat.Trimming = StringTrimming.EllipsisCharacter
-        ' libgdiplus clips text on a printer page to a rectangle in the wrong units, leaving the cells empty.
-        oStringFormat.FormatFlags = StringFormatFlags.NoClip
 
         'text formatting options for combobox
         oStringFormatComboBox = New StringFormat
@@ -165,6 +163,8 @@ Public Class cPrintGrid
         Dim oCell As DataGridViewCell
         'printer margins
         Dim mbounds As Rectangle
+
+        MatchTextToPage(e.Graphics)
 
         mbounds = e.MarginBounds
         nHeight = CType(mbounds.Top, Int16)
@@ -349,6 +349,17 @@ Public Class cPrintGrid
 #Region "Subs"
 
     ''' <summary>
+    ''' libgdiplus (Mono) places text in the printer's points whatever the page unit, while lines and
+    ''' the margins are in hundredths of an inch: there the page is set to points scaled to
+    ''' hundredths, so that both agree. Windows needs nothing.
+    ''' </summary>
+    Friend Shared Sub MatchTextToPage(ByVal g As Graphics)
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return
+        g.PageUnit = GraphicsUnit.Point
+        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+    End Sub
+
+    ''' <summary>
     ''' Must be set before PrintGrid, since both print events read the grid.
     ''' </summary>
     Public WriteOnly Property Dg() As DataGridView
@@ -436,6 +447,8 @@ Public Class cPrintGrid
                     ' Without this, the document would print with its own settings and ignore the
                     ' printer and options chosen in the dialog.
                     PrintDocument1.PrinterSettings = PrintDialog1.PrinterSettings
+                    ' Windows takes these page settings (landscape) with the printer settings; Mono does not.
+                    PrintDocument1.DefaultPageSettings = PrintDialog1.PrinterSettings.DefaultPageSettings
                     ' Print runs synchronously, raising BeginPrint and then PrintPage until
                     ' HasMorePages is False.
                     PrintDocument1.Print()

@@ -72,6 +72,7 @@ Partial Public Class frmSmartScan
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         ' Print the content of the Textbox.
         Try
+            cPrintGrid.MatchTextToPage(e.Graphics)
 
             Dim font As Font = txtResults.Font
             Dim rectPrintingArea As New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top, e.MarginBounds.Width, e.MarginBounds.Height)
