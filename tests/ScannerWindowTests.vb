@@ -203,4 +203,30 @@ Public Class ScannerWindowTests
         ShutDown(f)
     End Sub
 
+    <Fact>
+    Public Sub TheResultsTableIsShownAfterTheLoginALogOutAndRackMode()
+        FreshScanner()
+        PointCameraAtRack(8, 12)
+        Dim f = StartWithTCP()
+        Dim tabs = Find(Of TabControl)(f, "tabExport")
+        Dim shown As Func(Of Boolean) = Function() tabs.SelectedTab Is Find(Of TabPage)(f, "tabResults") AndAlso tabs.SelectedTab.Visible AndAlso Find(Of ToolStrip)(f, "ToolStrip3").Visible
+        Assert.True(shown())
+        ' Log out from another page, which the log out removes, and in again.
+        MenuItem(f, "Show TCP/IP Tab").Checked = True
+        tabs.SelectedTab = Find(Of TabPage)(f, "tabTCP")
+        AnswerDialogs(Sub() MenuItem(f, "Log Out").PerformClick(), {"admin/admin"})
+        Assert.True(shown())
+        Find(Of Button)(f, "btnSingleTubeMode").PerformClick()
+        Find(Of Button)(f, "btnSingleTubeMode").PerformClick()
+        Assert.Equal("Single Tube Mode", Find(Of Button)(f, "btnSingleTubeMode").Text)
+        Assert.True(shown())
+        Using client As New Net.Sockets.TcpClient("127.0.0.1", iPort)
+            Assert.Equal("OKS", Send(client, "S"))
+            PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+        End Using
+        Assert.True(shown())
+        Assert.Contains(TubeCode(7, 11), Find(Of TextBoxBase)(f, "txtResults").Text)
+        ShutDown(f)
+    End Sub
+
 End Class

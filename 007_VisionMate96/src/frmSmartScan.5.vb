@@ -87,6 +87,8 @@ Partial Public Class frmSmartScan
                     tabExport.TabPages.Remove(obj)
                 End If
             Next
+            ' Mono leaves the page that remains hidden when the selected page was removed.
+            tabResults.Show()
             tabExport.ResumeLayout()
 
             Application.DoEvents()
