@@ -23,8 +23,7 @@ Public Class ExportTests
         configure(f)
         Using client As New TcpClient("127.0.0.1", iPort)
             AnswerDialogs(Sub()
-                              Assert.Equal("OKS", Send(client, "S"))
-                              PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+                              ScanByTCP(f, client)
                               Pump(1000)
                           End Sub, aAnswers)
         End Using

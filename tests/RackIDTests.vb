@@ -36,8 +36,7 @@ Public Class RackIDTests
         MenuItem(f, sMethod).PerformClick()
         Find(Of Label)(f, "lbltickcount").Text = "0"
         Return AnswerDialogs(Sub()
-                                 Assert.Equal("OKS", Send(client, "S"))
-                                 PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+                                 ScanByTCP(f, client)
                                  Pump(500)
                              End Sub, If(answers, New String() {}))
     End Function
@@ -81,8 +80,7 @@ Public Class RackIDTests
         PointCameraAtRack(8, 12, codeAt:=QCCode(changed))
         Find(Of TextBoxBase)(f, "txtLog").Text = ""
         Find(Of Label)(f, "lbltickcount").Text = "0"
-        Assert.Equal("OKS", Send(client, "S"))
-        PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+        ScanByTCP(f, client)
         Pump(500)
         Return Find(Of TextBoxBase)(f, "txtLog").Lines.Where(Function(s) s.Contains("QC Check Failure")).Select(Function(s) Split(s, " User ID")(0).Split(New String() {"Tube "}, 2, StringSplitOptions.None)(1)).ToArray()
     End Function

@@ -9,11 +9,6 @@ Public Class ScanTests
         Return CStr(Find(Of DataGridView)(f, "dg").Rows(iRow).Cells(iCol).Value)
     End Function
 
-    Private Sub ScanByTCP(ByVal f As frmSmartScan, ByVal client As TcpClient)
-        Assert.Equal("OKS", Send(client, "S"))
-        PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
-    End Sub
-
     <Fact>
     Public Sub A96RackScannedByTCPShowsEachCodeNoTubeAndNoRead()
         FreshScanner()

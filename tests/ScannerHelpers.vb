@@ -72,6 +72,12 @@ Public Module ScannerHelpers
         Return f
     End Function
 
+    ''' <summary>Scans from a TCP/IP client ("S") and waits until the window shows the decode time.</summary>
+    Public Sub ScanByTCP(ByVal f As frmSmartScan, ByVal client As TcpClient)
+        Xunit.Assert.Equal("OKS", Send(client, "S"))
+        PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+    End Sub
+
     ''' <summary>Sends one command and returns the reply.</summary>
     Public Function Send(ByVal client As TcpClient, ByVal sCommand As String) As String
         Dim stream = client.GetStream()

@@ -193,8 +193,7 @@ Public Class ScannerWindowTests
         Dim f = StartWithTCP()
         MenuItem(f, "Show No Tube Values").PerformClick()
         Using client As New Net.Sockets.TcpClient("127.0.0.1", iPort)
-            Assert.Equal("OKS", Send(client, "S"))
-            PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+            ScanByTCP(f, client)
         End Using
         Dim grid = Find(Of DataGridView)(f, "dg")
         Assert.Equal(0.0, CDbl(grid.Rows(0).Cells(0).Value))
@@ -221,8 +220,7 @@ Public Class ScannerWindowTests
         Assert.Equal("Single Tube Mode", Find(Of Button)(f, "btnSingleTubeMode").Text)
         Assert.True(shown())
         Using client As New Net.Sockets.TcpClient("127.0.0.1", iPort)
-            Assert.Equal("OKS", Send(client, "S"))
-            PumpUntil(Function() Find(Of Label)(f, "lbltickcount").Text.EndsWith("msec"), 60000)
+            ScanByTCP(f, client)
         End Using
         Assert.True(shown())
         Assert.Contains(TubeCode(7, 11), Find(Of TextBoxBase)(f, "txtResults").Text)
