@@ -35,6 +35,8 @@ Public Class TCPTests
             Assert.Equal("OKA96", Send(client, "A"))
             Assert.Equal("OKA", Send(client, "A48"))
             Assert.Equal("OKA48", Send(client, "A"))
+            ' Two commands in one packet are both answered.
+            Assert.Equal("OKAOKA96", Send(client, "A96" & vbCr & "A"))
             Assert.Equal("OKI", Send(client, "IRACK-7"))
             Assert.Equal("OKBRACK-7", Send(client, "B"))
             Assert.Equal("OKM", Send(client, "M0"))
@@ -44,6 +46,10 @@ Public Class TCPTests
             Assert.Equal("OKP", Send(client, "PM0406"))
             Pump(500)
             Assert.Equal("OKCMatrix 24", Send(client, "C"))
+            ' Columns first, then rows.
+            Assert.Equal("OKP", Send(client, "PO0305"))
+            Pump(500)
+            Assert.Equal({5D, 3D}, {Find(Of NumericUpDown)(f, "numRows").Value, Find(Of NumericUpDown)(f, "numCols").Value})
             Assert.Equal("OKU", Send(client, "U1"))
             Pump(500)
             Assert.Equal("Rack Mode", Find(Of Button)(f, "btnSingleTubeMode").Text)

@@ -126,9 +126,9 @@ Public Class TCPSession
                             sReceived = sData.Trim(Chr(0))
                             Console.WriteLine("SReceived = " & sReceived)
                             sCommandBuffer = sCommandBuffer & sReceived
-                            ' Packets accumulate until a carriage return arrives. Trim then
-                            ' removes surrounding whitespace, including the carriage return,
-                            ' before the whole buffer goes out as one command.
+                            ' Packets accumulate until a carriage return arrives. Each command
+                            ' that a carriage return ends goes out, trimmed of surrounding
+                            ' whitespace, and the start of the next one stays in the buffer.
                             If InStr(sCommandBuffer, vbCr) Then
                                 'if the command comes in more than 1 packet ? 
                                 'if we assume that the commands end with the enter and no numbers ? 
@@ -136,10 +136,13 @@ Public Class TCPSession
                                 ' Runs on the receive thread, so every Got... event raised by
                                 ' ProcessCommand reaches its handlers on this thread, not the UI
                                 ' thread.
-                                pcd.Invoke(sCommandBuffer.Trim)
+                                Dim sCommands() As String = sCommandBuffer.Split(Chr(13))
+                                For iCommand As Integer = 0 To sCommands.Length - 2
+                                    pcd.Invoke(sCommands(iCommand).Trim)
+                                Next
                                 pcd = Nothing
-                                'clean the buffer as it contains already 1 end of command  
-                                sCommandBuffer = String.Empty
+                                'keep what follows the last end of command
+                                sCommandBuffer = sCommands(sCommands.Length - 1)
                             End If
                         End If
                     Else
@@ -224,8 +227,8 @@ Public Class TCPSession
                     vManufacturer = True
                     lRows = 0
                     lCols = 0
-                    ' Expects one letter plus two two-digit numbers. "G0705" passes G, 7 as rows
-                    ' and 5 as columns to the event.
+                    ' Expects one letter plus two two-digit numbers. "G0705" passes G, 5 as rows
+                    ' and 7 as columns to the event.
                     If scomm.Length = 5 Then
                         'check first letter
                         If Not (scomm.Substring(0, 1) = "M" Or scomm.Substring(0, 1) = "A" Or scomm.Substring(0, 1) = "N" Or scomm.Substring(0, 1) = "O" Or scomm.Substring(0, 1) = "G") Then
@@ -233,13 +236,13 @@ Public Class TCPSession
                         End If
                         'check end  2 numeric
                         If IsNumeric(scomm.Substring(1, 2)) Then
-                            lRows = CInt(scomm.Substring(1, 2))
+                            lCols = CInt(scomm.Substring(1, 2))
                         Else
                             vManufacturer = False
                         End If
                         'check last 2
                         If IsNumeric(scomm.Substring(3, 2)) Then
-                            lCols = CInt(scomm.Substring(3, 2))
+                            lRows = CInt(scomm.Substring(3, 2))
                         Else
                             vManufacturer = False
                         End If
@@ -358,7 +361,7 @@ Public Class TCPSession
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)
             ' After a failed send the socket is closed, so later sends fail until a new client
             ' connects.
-            If clientSocket.Connected = True Then
+            If Not clientSocket Is Nothing AndAlso clientSocket.Connected = True Then
                 clientSocket.Close()
             End If
 
