@@ -188,7 +188,7 @@ Public Class cPrintGrid
             mWidth.Add(nWidth)
 
             'keep track of header type
-            mType.Add(oDG.Rows(0).GetType)
+            mType.Add(GetType(DataGridViewRow))
 
             'set the next X position
             nX += nWidth
@@ -232,9 +232,10 @@ Public Class cPrintGrid
             'the page number, and then set the new page variable, and increment the page no
             'while setting more pages to true so we have another page to print the next
             'rows
-            If nHeight + nRowHeight >= e.MarginBounds.Height + e.MarginBounds.Top Then
-                ' The next row would reach the bottom margin, so the page ends here. iRow is local
-                ' to each call, so it counts only the rows drawn on this page.
+            If nHeight + nRowHeight * 2 >= e.MarginBounds.Height + e.MarginBounds.Top Then
+                ' The next row, drawn one row height below nHeight, would reach the bottom margin,
+                ' so the page ends here. iRow is local to each call, so it counts only the rows
+                ' drawn on this page.
                 DrawFooter(e, iRow)
 
                 'make the next page a new page
@@ -299,8 +300,7 @@ Public Class cPrintGrid
                 'increment the current height by the row height
                 nHeight = CType(nHeight + nRowHeight, Int16)
 
-                ' Every row header and cell is printed with Value.ToString, so each needs a Value
-                ' that is not Nothing.
+                ' A row header or cell with no Value prints as blank.
                 nCol = 0
 
                 'print row header backgound color
@@ -310,7 +310,7 @@ Public Class cPrintGrid
                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(CType(mX.Item(nCol), Integer), nHeight, CType(mWidth.Item(nCol), Integer), nRowHeight))
 
                 'print the row header text
-                e.Graphics.DrawString(oRow.HeaderCell.Value.ToString, oRow.HeaderCell.InheritedStyle.Font, New SolidBrush(oRow.HeaderCell.InheritedStyle.ForeColor), New RectangleF(CType(mX.Item(nCol), Single), nHeight, CType(mWidth.Item(nCol), Single), nRowHeight), oStringFormat)
+                e.Graphics.DrawString(Convert.ToString(oRow.HeaderCell.Value), oRow.HeaderCell.InheritedStyle.Font, New SolidBrush(oRow.HeaderCell.InheritedStyle.ForeColor), New RectangleF(CType(mX.Item(nCol), Single), nHeight, CType(mWidth.Item(nCol), Single), nRowHeight), oStringFormat)
 
                 'print all the other columns
                 For nCell = 0 To oDG.Columns.Count - 1
@@ -319,7 +319,7 @@ Public Class cPrintGrid
                     oCell = oRow.Cells(nCell)
 
                     'print cell text
-                    e.Graphics.DrawString(oCell.Value.ToString, oCell.InheritedStyle.Font, New SolidBrush(oCell.InheritedStyle.ForeColor), New RectangleF(CType(mX.Item(nCell + 1), Single), nHeight, CType(mWidth.Item(nCell + 1), Single), nRowHeight), oStringFormat)
+                    e.Graphics.DrawString(Convert.ToString(oCell.Value), oCell.InheritedStyle.Font, New SolidBrush(oCell.InheritedStyle.ForeColor), New RectangleF(CType(mX.Item(nCell + 1), Single), nHeight, CType(mWidth.Item(nCell + 1), Single), nRowHeight), oStringFormat)
 
                     'print dividing lines
                     e.Graphics.DrawRectangle(Pens.Black, New Rectangle(CType(mX.Item(nCell + 1), Integer), nHeight, CType(mWidth.Item(nCell + 1), Integer), nRowHeight))
@@ -435,20 +435,19 @@ Public Class cPrintGrid
         ' Any exception, including printer errors, returns False.
         Try
 
-            ' Landscape is set on the dialog's settings. It reaches the document only through the
-            ' assignment made after OK.
+            ' Landscape is set on the document's page settings once the printer is chosen: each
+            ' read of PrinterSettings.DefaultPageSettings may give a new object, which would lose it.
             With PrintDialog1
-
-                'landscape
-                .PrinterSettings.DefaultPageSettings.Landscape = True
 
                 'if the dialog was okay, then print
                 If .ShowDialog() = DialogResult.OK Then
                     ' Without this, the document would print with its own settings and ignore the
                     ' printer and options chosen in the dialog.
                     PrintDocument1.PrinterSettings = PrintDialog1.PrinterSettings
-                    ' Windows takes these page settings (landscape) with the printer settings; Mono does not.
                     PrintDocument1.DefaultPageSettings = PrintDialog1.PrinterSettings.DefaultPageSettings
+
+                    'landscape
+                    PrintDocument1.DefaultPageSettings.Landscape = True
                     ' Print runs synchronously, raising BeginPrint and then PrintPage until
                     ' HasMorePages is False.
                     PrintDocument1.Print()
