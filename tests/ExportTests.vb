@@ -113,6 +113,14 @@ Public Class ExportTests
         Using stream = File.OpenRead(sBook)
             Assert.Equal(2, New NPOI.HSSF.UserModel.HSSFWorkbook(stream).NumberOfSheets)
         End Using
+        ' A workbook that cannot be saved (its folder is a file) is reported.
+        xl.Directory = sBook
+        Dim texts = AnswerDialogs(Sub()
+                                      t = New Threading.Thread(AddressOf xl.SendRack)
+                                      t.Start()
+                                      PumpUntil(Function() Not t.IsAlive)
+                                  End Sub, {})
+        Assert.Single(texts, Function(s) s.StartsWith("Could not save to Excel file."))
         ShutDown(f)
     End Sub
 

@@ -53,7 +53,11 @@ Public Class ScannerStartTests
         f = StartScanner("admin/admin")
         Assert.False(MenuItem(f, "Enable AutoScan Function").Checked)
         Assert.Equal("40", Find(Of TextBox)(f, "txtExpectedVariable").Text)
-        ShutDown(f)
+        ' Settings that cannot be written are reported.
+        Dim sSettings As String = Module1.sConfigFolder() & "\MainSettings.config"
+        IO.File.Delete(sSettings)
+        IO.Directory.CreateDirectory(sSettings)
+        Assert.Contains(AnswerDialogs(Sub() ShutDown(f), {}), Function(s) s.Contains("MainSettings.config"))
     End Sub
 
 End Class

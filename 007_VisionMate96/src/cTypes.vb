@@ -105,8 +105,10 @@ Public Class cMainSettings
             ' Every public field is written, including ones that LoadAppSettings does not copy
             ' back.
             ap.Serialize(writer, Me)
+            SaveAppSettings = True
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             If Not (writer Is Nothing) Then
                 writer.Close()
             End If

@@ -470,7 +470,7 @@ Public Property DataLayout() As String
             End If
         Catch ex As Exception
             ' A failure to create the directory is only traced. The save below then fails and is
-            ' traced as well.
+            ' traced and shown.
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)
         End Try
 
@@ -968,11 +968,12 @@ Public Property DataLayout() As String
                 End Try
             End If
 
-            ' Reached only if every step above succeeded. Otherwise the exception is traced below
-            ' and nothing is saved, with no message to the user.
+            ' Reached only if every step above succeeded. Otherwise the exception is traced and
+            ' shown below, and nothing is saved.
             xlBook.SaveXls(sFullFileName)
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)
+            MessageBox.Show("Could not save to Excel file. " & ex.Message, "Excel Export", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         If Not xlBook Is Nothing Then
