@@ -160,13 +160,13 @@ Public Class Form1
         oReport.WriteToFile("SECTION - System Architecture", Nothing)
         oReport.WriteToFile(Nothing, Nothing)
 
-        ' The property value is in bytes. When it is not numeric, fRAM stays 0 and "0 GB" is
+        ' The property value is in kilobytes. When it is not numeric, fRAM stays 0 and "0 GB" is
         ' written.
         sResult = oDevices.GetSystemProperty("TotalPhysicalMemory", "LogicalMemoryConfiguration")
         fRAM = 0
         If IsNumeric(sResult) Then
             fRAM = sResult
-            ' Example: 8589934592 bytes / 1024 / 1024 = 8192.
+            ' Example: 8388608 KB / 1024 / 1024 = 8.
             fRAM = fRAM / 1024
             fRAM = fRAM / 1024
         End If
@@ -179,7 +179,7 @@ Public Class Form1
         oReport.WriteToFile("System Manufacturer", oDevices.GetSystemProperty("Manufacturer", "ComputerSystem"))
 
         'Model
-        oReport.WriteToFile("System Manufacturer", oDevices.GetSystemProperty("Model", "ComputerSystem"))
+        oReport.WriteToFile("System Model", oDevices.GetSystemProperty("Model", "ComputerSystem"))
 
         'OS
         oReport.WriteToFile("Operating System", oDevices.GetSystemProperty("Caption", "OperatingSystem"))

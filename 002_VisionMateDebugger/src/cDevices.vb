@@ -160,7 +160,7 @@ Public Class cDevices
 
 
         Catch ex As Exception
-            Return "ex.message"
+            Return ex.Message
         End Try
 
 

@@ -4,7 +4,7 @@ Public Class cReport
     ''' <summary>
     ''' Fixed per instance, so all writes append to one file.
     ''' </summary>
-    Private sFilePath As String = Application.StartupPath + "\" + Now.ToString("ddMMyyyy hhmmss") + ".txt"
+    Private sFilePath As String = Application.StartupPath + "\" + Now.ToString("ddMMyyyy HHmmss") + ".txt"
 
     Public Function CopyToDesktop() As String
 
@@ -39,6 +39,7 @@ Public Class cReport
             System.GC.Collect()
             Return True
         Catch ex As Exception
+            If Not oWriter Is Nothing Then oWriter.Close()
             Return False
         End Try
     End Function

@@ -221,6 +221,8 @@ Public Class DalmeNo
             'sample code to read from port 
             'reading back, no try catch, handled through method implementation
             FT_Status = FT_GetBitMode(FT_Handle, bytReturnValue)
+            ' A failed read (e.g. the board unplugged) leaves the switches as they were.
+            If FT_Status <> FT_OK Then Return
 
             blState = GetBits(bytReturnValue)
 

@@ -32,9 +32,13 @@ Public Class frmTestLights
             MessageBox.Show(ex.Message)
         Finally
             ' Runs after each Return or error, leaving the lights off and the port closed; skipped
-            ' if the instance was never created.
+            ' if the instance was never created. An error switching the lights off is passed
+            ' over here, so that the port is still closed.
             If Not SensorInstance Is Nothing Then
-                SensorInstance.Lights(False)
+                Try
+                    SensorInstance.Lights(False)
+                Catch ex As Exception
+                End Try
                 SensorInstance.ClosePort()
                 SensorInstance = Nothing
             End If

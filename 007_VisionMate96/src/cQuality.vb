@@ -160,7 +160,7 @@ Public Class cQuality
 
     ''' <summary>
     ''' Only the enabled checks run, always in the order length, prefix, mask, density, sequential.
-    ''' Each one raises its own result event.
+    ''' Each one raises its own result event; with none enabled, NoChecksResult is raised.
     ''' </summary>
     Public Sub CheckRack()
         Dim blNoChecks As Boolean = True
@@ -188,6 +188,8 @@ Public Class cQuality
             blNoChecks = False
             CheckSequential()
         End If
+
+        If blNoChecks Then RaiseEvent NoChecksResult()
     End Sub
 
     Private Function ConvertTubesArray() As String()

@@ -464,9 +464,9 @@ Partial Public Class frmSmartScan
                 Dim blInitOK As Boolean = LoadConfig()
 
 
-                ' The status flags are reset so the next status request reports an idle,
-                ' initialised unit.
-                oStatus.isInitialised = True
+                ' The status flags are reset so the next status request reports an idle unit,
+                ' initialised when the configuration loaded.
+                oStatus.isInitialised = blInitOK
                 oStatus.isScanning = False
                 oStatus.DataSent = False
                 oStatus.DataReady = False

@@ -413,7 +413,7 @@ Partial Public Class frmSmartScan
         Dim newchannel As System.Runtime.Remoting.Channels.Tcp.TcpChannel
         Try
 
-            prvSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full
+            prvSink.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
             props("port") = 0
             props("name") = "VMHS1"
             props("rejectRemoteRequests") = True
@@ -463,8 +463,10 @@ Partial Public Class frmSmartScan
     Public Sub ReceiveLibCall(ByVal message As String)
 
         Try
-            sRemoteMessage = message
-            ShowRemoteMessage()
+            SyncLock oRemoteMessageLock
+                sRemoteMessage = message
+                ShowRemoteMessage()
+            End SyncLock
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)
         End Try
@@ -528,9 +530,9 @@ Partial Public Class frmSmartScan
                     ElseIf sRemoteMessage.StartsWith("Visible") Then
                         Value = sRemoteMessage.Replace("Visible", String.Empty)
                         If Value = "True" Then
-                            Me.WindowState = FormWindowState.Minimized
-                        Else
                             Me.WindowState = FormWindowState.Maximized
+                        Else
+                            Me.WindowState = FormWindowState.Minimized
                         End If
                     End If
 

@@ -88,14 +88,18 @@ Partial Public Class frmSmartScan
             Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString())
         End Try
 
-        ' This block has no Try. It only finds a live sensor when the block above threw before
-        ' clearing the field.
-        If Not SteribarSensor Is Nothing Then
-            SteribarSensor.ClosePort()
-            SteribarSensor.Dispose()
-            SteribarSensor = Nothing
-            GC.Collect()
-        End If
+        ' This block only finds a live sensor when the block above threw before clearing the
+        ' field.
+        Try
+            If Not SteribarSensor Is Nothing Then
+                SteribarSensor.ClosePort()
+                SteribarSensor.Dispose()
+                SteribarSensor = Nothing
+                GC.Collect()
+            End If
+        Catch ex
+            Trace.TraceError(System.Reflection.MethodInfo.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString())
+        End Try
 
         Try
             If Not oCallback Is Nothing Then

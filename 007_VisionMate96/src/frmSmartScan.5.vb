@@ -547,7 +547,7 @@ Partial Public Class frmSmartScan
                 ' Only sets a flag here. The rack ID label keeps its previous text.
                 blAskForRackID = True
             ElseIf mnuRackIDDate.Checked Then
-                lblRackID.Text = Now.ToString("yyyyMMdd-hhmmss")
+                lblRackID.Text = Now.ToString("yyyyMMdd-HHmmss")
             ElseIf mnuRackIDFixed.Checked Then
                 lblRackID.Text = txtRackIDFixed.Text
             ElseIf mnuRackID1D.Checked Then

@@ -169,7 +169,7 @@ Partial Public Class frmSmartScan
                     lblReads.ForeColor = Color.Red
                     lblTubesReadText.ForeColor = Color.Red
                 End If
-                LogMessage("Scan Finished:   Read time: " & lbltickcount.Text & " msec" & "   Rack ID: " & lblRackID.Text)
+                LogMessage("Scan Finished:   Read time: " & lbltickcount.Text & "   Rack ID: " & lblRackID.Text)
                 ShowStatus("Ready")
                 LogMessage("Rack Results: " & iReads.ToString & " reads; " & iNoReads.ToString & " no reads; " & iNoTubes.ToString & " no tubes; " & oRackDef.ExpectedTubes.ToString & " expected reads")
                 blScanning = False

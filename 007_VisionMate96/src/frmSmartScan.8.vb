@@ -214,9 +214,12 @@ Partial Public Class frmSmartScan
             ' False truncates an existing file, and the dialog has already asked before
             ' overwriting.
             sw = New StreamWriter(oSave.FileName, False)
-            sw.Write(txtResults.Text)
-            sw.Flush()
-            sw.Close()
+            Try
+                sw.Write(txtResults.Text)
+                sw.Flush()
+            Finally
+                sw.Close()
+            End Try
             sw = Nothing
             GC.Collect()
         Catch ex As Exception
@@ -262,9 +265,12 @@ Partial Public Class frmSmartScan
             ' Writes the control's Text property, so only the characters of the log are saved, not
             ' its formatting.
             sw = New StreamWriter(oSave.FileName, False)
-            sw.Write(txtLog.Text)
-            sw.Flush()
-            sw.Close()
+            Try
+                sw.Write(txtLog.Text)
+                sw.Flush()
+            Finally
+                sw.Close()
+            End Try
             sw = Nothing
             GC.Collect()
         Catch ex As Exception
@@ -316,7 +322,7 @@ Partial Public Class frmSmartScan
             Else
                 ' New entries are prepended, so the newest message is always at the top. "hh" is a
                 ' 12-hour clock.
-                txtTCPLog.Text = Now.ToShortDateString & " " & Now.ToString("hh:mm:ss") & " " & sTCPMessage & vbCrLf & txtTCPLog.Text
+                txtTCPLog.Text = Now.ToShortDateString & " " & Now.ToString("HH:mm:ss") & " " & sTCPMessage & vbCrLf & txtTCPLog.Text
             End If
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)

@@ -468,9 +468,8 @@ Partial Public Class frmSmartScan
     End Sub
     Private Sub LogMessage(ByVal sMessage As String)
         Try
-            ' "hh" is a 12-hour clock with no AM/PM marker, so 01:00 and 13:00 both print as "01".
             ' The user ID is read from the label at the moment of logging.
-            sMessage = Now.ToString("yyyyMMdd hh:mm:ss") & " " & sMessage & " User ID: " & lblUserID.Text
+            sMessage = Now.ToString("yyyyMMdd HH:mm:ss") & " " & sMessage & " User ID: " & lblUserID.Text
             ' The newest entry goes at the top. The whole log text is rebuilt on every call.
             txtLog.Text = sMessage & vbCrLf & txtLog.Text
         Catch ex As Exception

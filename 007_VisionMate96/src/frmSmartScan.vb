@@ -373,6 +373,8 @@ Partial Public Class frmSmartScan
 
 #Region "Remoting Message Holder"
     Dim sRemoteMessage As String
+    ' Held while one remote message is handled, so that another cannot overwrite sRemoteMessage.
+    Private ReadOnly oRemoteMessageLock As New Object
 #End Region
 
     Dim server As IVMControl.IVMControl

@@ -21,7 +21,7 @@ Partial Public Class frmSplash
                 ' AutoFlush writes each trace line to the file straight away, without an explicit
                 ' flush.
                 Trace.AutoFlush = True
-                Dim FileStream As New TextWriterTraceListener(VisionMate_96.Module1.sTraceFolder & "\" & Now.ToString("yyyyMMddhhmmss") & ".txt")
+                Dim FileStream As New TextWriterTraceListener(VisionMate_96.Module1.sTraceFolder & "\" & Now.ToString("yyyyMMddHHmmss") & ".txt")
                 'Add a listener.
                 Trace.Listeners.Add(FileStream)
                 'Write some trace output.
