@@ -320,8 +320,7 @@ Partial Public Class frmSmartScan
             If Me.InvokeRequired Then
                 Me.Invoke(New MethodInvoker(AddressOf ShowTCP))
             Else
-                ' New entries are prepended, so the newest message is always at the top. "hh" is a
-                ' 12-hour clock.
+                ' New entries are prepended, so the newest message is always at the top.
                 txtTCPLog.Text = Now.ToShortDateString & " " & Now.ToString("HH:mm:ss") & " " & sTCPMessage & vbCrLf & txtTCPLog.Text
             End If
         Catch ex As Exception
