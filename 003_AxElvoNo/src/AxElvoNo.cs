@@ -21,206 +21,55 @@ namespace AxElvoNo
 		private AxHost.ConnectionPointCookie cookie;
 		
 		
+		public event System.EventHandler Started;
 
-public event System.EventHandler Started
-{
-add { started = (EventHandler) System.Delegate.Combine(started, value); }
-remove { started = (EventHandler) System.Delegate.Remove(started, value); }
-}
-EventHandler started;
+		public event System.EventHandler Paused;
 
+		public event System.EventHandler Stopped;
 
-public event System.EventHandler Paused
-{
-add { paused = (EventHandler) System.Delegate.Combine(paused, value); }
-remove { paused = (EventHandler) System.Delegate.Remove(paused, value); }
-}
-EventHandler paused;
+		public event System.EventHandler EndOfStream;
 
+		public event _IElvoNoEvents_LogMessageEventHandler LogMessage;
 
-public event System.EventHandler Stopped
-{
-add { stopped = (EventHandler) System.Delegate.Combine(stopped, value); }
-remove { stopped = (EventHandler) System.Delegate.Remove(stopped, value); }
-}
-EventHandler stopped;
+		public event _IElvoNoEvents_OnVideoWindowMouseMoveEventHandler OnVideoWindowMouseMove;
 
+		public event _IElvoNoEvents_OnVideoWindowLButtonDownEventHandler OnVideoWindowLButtonDown;
 
-public event System.EventHandler EndOfStream
-{
-add { endOfStream = (EventHandler) System.Delegate.Combine(endOfStream, value); }
-remove { endOfStream = (EventHandler) System.Delegate.Remove(endOfStream, value); }
-}
-EventHandler endOfStream;
+		public event _IElvoNoEvents_OnVideoWindowLButtonUpEventHandler OnVideoWindowLButtonUp;
 
+		public event _IElvoNoEvents_OnVideoWindowRButtonDownEventHandler OnVideoWindowRButtonDown;
 
-public event _IElvoNoEvents_LogMessageEventHandler LogMessage
-{
-add { logMessage = (_IElvoNoEvents_LogMessageEventHandler) System.Delegate.Combine(logMessage, value); }
-remove { logMessage = (_IElvoNoEvents_LogMessageEventHandler) System.Delegate.Remove(logMessage, value); }
-}
-_IElvoNoEvents_LogMessageEventHandler logMessage;
+		public event _IElvoNoEvents_OnVideoWindowRButtonUpEventHandler OnVideoWindowRButtonUp;
 
+		public event _IElvoNoEvents_OnVideoWindowMButtonDownEventHandler OnVideoWindowMButtonDown;
 
-public event _IElvoNoEvents_OnVideoWindowMouseMoveEventHandler OnVideoWindowMouseMove
-{
-add { videoWindowMouseMove = (_IElvoNoEvents_OnVideoWindowMouseMoveEventHandler) System.Delegate.Combine(videoWindowMouseMove, value); }
-remove { videoWindowMouseMove = (_IElvoNoEvents_OnVideoWindowMouseMoveEventHandler) System.Delegate.Remove(videoWindowMouseMove, value); }
-}
-_IElvoNoEvents_OnVideoWindowMouseMoveEventHandler videoWindowMouseMove;
+		public event _IElvoNoEvents_OnVideoWindowMButtonUpEventHandler OnVideoWindowMButtonUp;
 
+		public event _IElvoNoEvents_OnVideoWindowKeyEventHandler OnVideoWindowKey;
 
-public event _IElvoNoEvents_OnVideoWindowLButtonDownEventHandler OnVideoWindowLButtonDown
-{
-add { videoWindowLButtonDown = (_IElvoNoEvents_OnVideoWindowLButtonDownEventHandler) System.Delegate.Combine(videoWindowLButtonDown, value); }
-remove { videoWindowLButtonDown = (_IElvoNoEvents_OnVideoWindowLButtonDownEventHandler) System.Delegate.Remove(videoWindowLButtonDown, value); }
-}
-_IElvoNoEvents_OnVideoWindowLButtonDownEventHandler videoWindowLButtonDown;
+		public event _IElvoNoEvents_FilterEventEventHandler FilterEvent;
 
+		public event _IElvoNoEvents_OnFilterCreatedEventHandler OnFilterCreated;
 
-public event _IElvoNoEvents_OnVideoWindowLButtonUpEventHandler OnVideoWindowLButtonUp
-{
-add { videoWindowLButtonUp = (_IElvoNoEvents_OnVideoWindowLButtonUpEventHandler) System.Delegate.Combine(videoWindowLButtonUp, value); }
-remove { videoWindowLButtonUp = (_IElvoNoEvents_OnVideoWindowLButtonUpEventHandler) System.Delegate.Remove(videoWindowLButtonUp, value); }
-}
-_IElvoNoEvents_OnVideoWindowLButtonUpEventHandler videoWindowLButtonUp;
+		public event _IElvoNoEvents_OnInputPinConnectedEventHandler OnInputPinConnected;
 
+		public event _IElvoNoEvents_OnOutputPinConnectedEventHandler OnOutputPinConnected;
 
-public event _IElvoNoEvents_OnVideoWindowRButtonDownEventHandler OnVideoWindowRButtonDown
-{
-add { videoWindowRButtonDown = (_IElvoNoEvents_OnVideoWindowRButtonDownEventHandler) System.Delegate.Combine(videoWindowRButtonDown, value); }
-remove { videoWindowRButtonDown = (_IElvoNoEvents_OnVideoWindowRButtonDownEventHandler) System.Delegate.Remove(videoWindowRButtonDown, value); }
-}
-_IElvoNoEvents_OnVideoWindowRButtonDownEventHandler videoWindowRButtonDown;
+		public event _IElvoNoEvents_OnFilterCreatedVBEventHandler OnFilterCreatedVB;
 
+		public event _IElvoNoEvents_OnInputPinConnectedVBEventHandler OnInputPinConnectedVB;
 
-public event _IElvoNoEvents_OnVideoWindowRButtonUpEventHandler OnVideoWindowRButtonUp
-{
-add { videoWindowRButtonUp = (_IElvoNoEvents_OnVideoWindowRButtonUpEventHandler) System.Delegate.Combine(videoWindowRButtonUp, value); }
-remove { videoWindowRButtonUp = (_IElvoNoEvents_OnVideoWindowRButtonUpEventHandler) System.Delegate.Remove(videoWindowRButtonUp, value); }
-}
-_IElvoNoEvents_OnVideoWindowRButtonUpEventHandler videoWindowRButtonUp;
+		public event _IElvoNoEvents_OnOutputPinConnectedVBEventHandler OnOutputPinConnectedVB;
 
+		public event _IElvoNoEvents_DeviceChangedEventHandler DeviceChanged;
 
-public event _IElvoNoEvents_OnVideoWindowMButtonDownEventHandler OnVideoWindowMButtonDown
-{
-add { videoWindowMButtonDown = (_IElvoNoEvents_OnVideoWindowMButtonDownEventHandler) System.Delegate.Combine(videoWindowMButtonDown, value); }
-remove { videoWindowMButtonDown = (_IElvoNoEvents_OnVideoWindowMButtonDownEventHandler) System.Delegate.Remove(videoWindowMButtonDown, value); }
-}
-_IElvoNoEvents_OnVideoWindowMButtonDownEventHandler videoWindowMButtonDown;
+		public event _IElvoNoEvents_OnDSEventEventHandler OnDSEvent;
 
+		public event _IElvoNoEvents_ExternalHTTPRequestEventHandler ExternalHTTPRequest;
 
-public event _IElvoNoEvents_OnVideoWindowMButtonUpEventHandler OnVideoWindowMButtonUp
-{
-add { videoWindowMButtonUp = (_IElvoNoEvents_OnVideoWindowMButtonUpEventHandler) System.Delegate.Combine(videoWindowMButtonUp, value); }
-remove { videoWindowMButtonUp = (_IElvoNoEvents_OnVideoWindowMButtonUpEventHandler) System.Delegate.Remove(videoWindowMButtonUp, value); }
-}
-_IElvoNoEvents_OnVideoWindowMButtonUpEventHandler videoWindowMButtonUp;
+		public event _IElvoNoEvents_OnConnectFinischedEventHandler OnConnectFinisched;
 
-
-public event _IElvoNoEvents_OnVideoWindowKeyEventHandler OnVideoWindowKey
-{
-add { videoWindowKey = (_IElvoNoEvents_OnVideoWindowKeyEventHandler) System.Delegate.Combine(videoWindowKey, value); }
-remove { videoWindowKey = (_IElvoNoEvents_OnVideoWindowKeyEventHandler) System.Delegate.Remove(videoWindowKey, value); }
-}
-_IElvoNoEvents_OnVideoWindowKeyEventHandler videoWindowKey;
-
-
-public event _IElvoNoEvents_FilterEventEventHandler FilterEvent
-{
-add { filterEvent = (_IElvoNoEvents_FilterEventEventHandler) System.Delegate.Combine(filterEvent, value); }
-remove { filterEvent = (_IElvoNoEvents_FilterEventEventHandler) System.Delegate.Remove(filterEvent, value); }
-}
-_IElvoNoEvents_FilterEventEventHandler filterEvent;
-
-
-public event _IElvoNoEvents_OnFilterCreatedEventHandler OnFilterCreated
-{
-add { filterCreated = (_IElvoNoEvents_OnFilterCreatedEventHandler) System.Delegate.Combine(filterCreated, value); }
-remove { filterCreated = (_IElvoNoEvents_OnFilterCreatedEventHandler) System.Delegate.Remove(filterCreated, value); }
-}
-_IElvoNoEvents_OnFilterCreatedEventHandler filterCreated;
-
-
-public event _IElvoNoEvents_OnInputPinConnectedEventHandler OnInputPinConnected
-{
-add { inputPinConnected = (_IElvoNoEvents_OnInputPinConnectedEventHandler) System.Delegate.Combine(inputPinConnected, value); }
-remove { inputPinConnected = (_IElvoNoEvents_OnInputPinConnectedEventHandler) System.Delegate.Remove(inputPinConnected, value); }
-}
-_IElvoNoEvents_OnInputPinConnectedEventHandler inputPinConnected;
-
-
-public event _IElvoNoEvents_OnOutputPinConnectedEventHandler OnOutputPinConnected
-{
-add { outputPinConnected = (_IElvoNoEvents_OnOutputPinConnectedEventHandler) System.Delegate.Combine(outputPinConnected, value); }
-remove { outputPinConnected = (_IElvoNoEvents_OnOutputPinConnectedEventHandler) System.Delegate.Remove(outputPinConnected, value); }
-}
-_IElvoNoEvents_OnOutputPinConnectedEventHandler outputPinConnected;
-
-
-public event _IElvoNoEvents_OnFilterCreatedVBEventHandler OnFilterCreatedVB
-{
-add { filterCreatedVB = (_IElvoNoEvents_OnFilterCreatedVBEventHandler) System.Delegate.Combine(filterCreatedVB, value); }
-remove { filterCreatedVB = (_IElvoNoEvents_OnFilterCreatedVBEventHandler) System.Delegate.Remove(filterCreatedVB, value); }
-}
-_IElvoNoEvents_OnFilterCreatedVBEventHandler filterCreatedVB;
-
-
-public event _IElvoNoEvents_OnInputPinConnectedVBEventHandler OnInputPinConnectedVB
-{
-add { inputPinConnectedVB = (_IElvoNoEvents_OnInputPinConnectedVBEventHandler) System.Delegate.Combine(inputPinConnectedVB, value); }
-remove { inputPinConnectedVB = (_IElvoNoEvents_OnInputPinConnectedVBEventHandler) System.Delegate.Remove(inputPinConnectedVB, value); }
-}
-_IElvoNoEvents_OnInputPinConnectedVBEventHandler inputPinConnectedVB;
-
-
-public event _IElvoNoEvents_OnOutputPinConnectedVBEventHandler OnOutputPinConnectedVB
-{
-add { outputPinConnectedVB = (_IElvoNoEvents_OnOutputPinConnectedVBEventHandler) System.Delegate.Combine(outputPinConnectedVB, value); }
-remove { outputPinConnectedVB = (_IElvoNoEvents_OnOutputPinConnectedVBEventHandler) System.Delegate.Remove(outputPinConnectedVB, value); }
-}
-_IElvoNoEvents_OnOutputPinConnectedVBEventHandler outputPinConnectedVB;
-
-
-public event _IElvoNoEvents_DeviceChangedEventHandler DeviceChanged
-{
-add { deviceChanged = (_IElvoNoEvents_DeviceChangedEventHandler) System.Delegate.Combine(deviceChanged, value); }
-remove { deviceChanged = (_IElvoNoEvents_DeviceChangedEventHandler) System.Delegate.Remove(deviceChanged, value); }
-}
-_IElvoNoEvents_DeviceChangedEventHandler deviceChanged;
-
-
-public event _IElvoNoEvents_OnDSEventEventHandler OnDSEvent
-{
-add { dsEvent = (_IElvoNoEvents_OnDSEventEventHandler) System.Delegate.Combine(dsEvent, value); }
-remove { dsEvent = (_IElvoNoEvents_OnDSEventEventHandler) System.Delegate.Remove(dsEvent, value); }
-}
-_IElvoNoEvents_OnDSEventEventHandler dsEvent;
-
-
-public event _IElvoNoEvents_ExternalHTTPRequestEventHandler ExternalHTTPRequest
-{
-add { externalHTTPRequest = (_IElvoNoEvents_ExternalHTTPRequestEventHandler) System.Delegate.Combine(externalHTTPRequest, value); }
-remove { externalHTTPRequest = (_IElvoNoEvents_ExternalHTTPRequestEventHandler) System.Delegate.Remove(externalHTTPRequest, value); }
-}
-_IElvoNoEvents_ExternalHTTPRequestEventHandler externalHTTPRequest;
-
-
-public event _IElvoNoEvents_OnConnectFinischedEventHandler OnConnectFinisched
-{
-add { connectFinisched = (_IElvoNoEvents_OnConnectFinischedEventHandler) System.Delegate.Combine(connectFinisched, value); }
-remove { connectFinisched = (_IElvoNoEvents_OnConnectFinischedEventHandler) System.Delegate.Remove(connectFinisched, value); }
-}
-_IElvoNoEvents_OnConnectFinischedEventHandler connectFinisched;
-
-
-public event _IElvoNoEvents_OnConnectFinischedVBEventHandler OnConnectFinischedVB
-{
-add { connectFinischedVB = (_IElvoNoEvents_OnConnectFinischedVBEventHandler) System.Delegate.Combine(connectFinischedVB, value); }
-remove { connectFinischedVB = (_IElvoNoEvents_OnConnectFinischedVBEventHandler) System.Delegate.Remove(connectFinischedVB, value); }
-}
-_IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
-
+		public event _IElvoNoEvents_OnConnectFinischedVBEventHandler OnConnectFinischedVB;
 		public AxElvoNo() : 
 				base("b0c8c80b-1653-4676-bbaf-31d1459bc7e7")
 		{
@@ -236,7 +85,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 			{
 				if (ocx != null && PropsValid())
 				{
-					return GetColorFromOleColor(((IElvoNo) ocx).BackColor);
+					return GetColorFromOleColor(ocx.BackColor);
 				}
 				else
 				{
@@ -248,7 +97,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 				base.BackColor = value;
 				if (ocx != null)
 				{
-					((IElvoNo) ocx).BackColor = GetOleColorFromColor(value);
+					ocx.BackColor = GetOleColorFromColor(value);
 				}
 			}
 		}
@@ -260,7 +109,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 			{
 				if (ocx != null && PropsValid())
 				{
-					return ((IElvoNo) ocx).Enabled;
+					return ocx.Enabled;
 				}
 				else
 				{
@@ -272,7 +121,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 				base.Enabled = value;
 				if (ocx != null)
 				{
-					((IElvoNo) ocx).Enabled = value;
+					ocx.Enabled = value;
 				}
 			}
 		}
@@ -286,7 +135,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 				{
 					throw new InvalidActiveXStateException("HWND", ActiveXInvokeKind.PropertyGet);
 				}
-				return ((IElvoNo) ocx).HWND;
+				return ocx.HWND;
 			}
 		}
 
@@ -300,7 +149,7 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 			{
 				throw new InvalidActiveXStateException("AboutBox", ActiveXInvokeKind.MethodInvoke);
 			}
-			((IElvoNo) ocx).AboutBox();
+			ocx.AboutBox();
 		}
 		
 		#endregion
@@ -352,128 +201,128 @@ _IElvoNoEvents_OnConnectFinischedVBEventHandler connectFinischedVB;
 
 		internal void RaiseOnStarted(object sender, EventArgs e)
 		{
-			if (started != null) 
-				started(sender, e);
+			if (Started != null) 
+				Started(sender, e);
 		}
 		internal void RaiseOnPaused(object sender, EventArgs e)
 		{
-			if (paused != null) 
-				paused(sender, e);
+			if (Paused != null) 
+				Paused(sender, e);
 		}
 		internal void RaiseOnStopped(object sender, EventArgs e)
 		{
-			if (stopped != null) 
-				stopped(sender, e);
+			if (Stopped != null) 
+				Stopped(sender, e);
 		}
 		internal void RaiseOnEndOfStream(object sender, EventArgs e)
 		{
-			if (endOfStream != null) 
-				endOfStream(sender, e);
+			if (EndOfStream != null) 
+				EndOfStream(sender, e);
 		}
 		internal void RaiseOnLogMessage(object sender, _IElvoNoEvents_LogMessageEvent e)
 		{
-			if (logMessage != null) 
-				logMessage(sender, e);
+			if (LogMessage != null) 
+				LogMessage(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowMouseMove(object sender, _IElvoNoEvents_OnVideoWindowMouseMoveEvent e)
 		{
-			if (videoWindowMouseMove != null) 
-				videoWindowMouseMove(sender, e);
+			if (OnVideoWindowMouseMove != null) 
+				OnVideoWindowMouseMove(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowLButtonDown(object sender, _IElvoNoEvents_OnVideoWindowLButtonDownEvent e)
 		{
-			if (videoWindowLButtonDown != null) 
-				videoWindowLButtonDown(sender, e);
+			if (OnVideoWindowLButtonDown != null) 
+				OnVideoWindowLButtonDown(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowLButtonUp(object sender, _IElvoNoEvents_OnVideoWindowLButtonUpEvent e)
 		{
-			if (videoWindowLButtonUp != null) 
-				videoWindowLButtonUp(sender, e);
+			if (OnVideoWindowLButtonUp != null) 
+				OnVideoWindowLButtonUp(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowRButtonDown(object sender, _IElvoNoEvents_OnVideoWindowRButtonDownEvent e)
 		{
-			if (videoWindowRButtonDown != null) 
-				videoWindowRButtonDown(sender, e);
+			if (OnVideoWindowRButtonDown != null) 
+				OnVideoWindowRButtonDown(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowRButtonUp(object sender, _IElvoNoEvents_OnVideoWindowRButtonUpEvent e)
 		{
-			if (videoWindowRButtonUp != null) 
-				videoWindowRButtonUp(sender, e);
+			if (OnVideoWindowRButtonUp != null) 
+				OnVideoWindowRButtonUp(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowMButtonDown(object sender, _IElvoNoEvents_OnVideoWindowMButtonDownEvent e)
 		{
-			if (videoWindowMButtonDown != null) 
-				videoWindowMButtonDown(sender, e);
+			if (OnVideoWindowMButtonDown != null) 
+				OnVideoWindowMButtonDown(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowMButtonUp(object sender, _IElvoNoEvents_OnVideoWindowMButtonUpEvent e)
 		{
-			if (videoWindowMButtonUp != null) 
-				videoWindowMButtonUp(sender, e);
+			if (OnVideoWindowMButtonUp != null) 
+				OnVideoWindowMButtonUp(sender, e);
 		}
 		internal void RaiseOnOnVideoWindowKey(object sender, _IElvoNoEvents_OnVideoWindowKeyEvent e)
 		{
-			if (videoWindowKey != null) 
-				videoWindowKey(sender, e);
+			if (OnVideoWindowKey != null) 
+				OnVideoWindowKey(sender, e);
 		}
 		internal void RaiseOnFilterEvent(object sender, _IElvoNoEvents_FilterEventEvent e)
 		{
-			if (filterEvent != null) 
-				filterEvent(sender, e);
+			if (FilterEvent != null) 
+				FilterEvent(sender, e);
 		}
 		internal void RaiseOnOnFilterCreated(object sender, _IElvoNoEvents_OnFilterCreatedEvent e)
 		{
-			if (filterCreated != null) 
-				filterCreated(sender, e);
+			if (OnFilterCreated != null) 
+				OnFilterCreated(sender, e);
 		}
 		internal void RaiseOnOnInputPinConnected(object sender, _IElvoNoEvents_OnInputPinConnectedEvent e)
 		{
-			if (inputPinConnected != null) 
-				inputPinConnected(sender, e);
+			if (OnInputPinConnected != null) 
+				OnInputPinConnected(sender, e);
 		}
 		internal void RaiseOnOnOutputPinConnected(object sender, _IElvoNoEvents_OnOutputPinConnectedEvent e)
 		{
-			if (outputPinConnected != null) 
-				outputPinConnected(sender, e);
+			if (OnOutputPinConnected != null) 
+				OnOutputPinConnected(sender, e);
 		}
 		internal void RaiseOnOnFilterCreatedVB(object sender, _IElvoNoEvents_OnFilterCreatedVBEvent e)
 		{
-			if (filterCreatedVB != null) 
-				filterCreatedVB(sender, e);
+			if (OnFilterCreatedVB != null) 
+				OnFilterCreatedVB(sender, e);
 		}
 		internal void RaiseOnOnInputPinConnectedVB(object sender, _IElvoNoEvents_OnInputPinConnectedVBEvent e)
 		{
-			if (inputPinConnectedVB != null) 
-				inputPinConnectedVB(sender, e);
+			if (OnInputPinConnectedVB != null) 
+				OnInputPinConnectedVB(sender, e);
 		}
 		internal void RaiseOnOnOutputPinConnectedVB(object sender, _IElvoNoEvents_OnOutputPinConnectedVBEvent e)
 		{
-			if (outputPinConnectedVB != null) 
-				outputPinConnectedVB(sender, e);
+			if (OnOutputPinConnectedVB != null) 
+				OnOutputPinConnectedVB(sender, e);
 		}
 		internal void RaiseOnDeviceChanged(object sender, _IElvoNoEvents_DeviceChangedEvent e)
 		{
-			if (deviceChanged != null) 
-				deviceChanged(sender, e);
+			if (DeviceChanged != null) 
+				DeviceChanged(sender, e);
 		}
 		internal void RaiseOnOnDSEvent(object sender, _IElvoNoEvents_OnDSEventEvent e)
 		{
-			if (dsEvent != null) 
-				dsEvent(sender, e);
+			if (OnDSEvent != null) 
+				OnDSEvent(sender, e);
 		}
 		internal void RaiseOnExternalHTTPRequest(object sender, _IElvoNoEvents_ExternalHTTPRequestEvent e)
 		{
-			if (externalHTTPRequest != null) 
-				externalHTTPRequest(sender, e);
+			if (ExternalHTTPRequest != null) 
+				ExternalHTTPRequest(sender, e);
 		}
 		internal void RaiseOnOnConnectFinisched(object sender, _IElvoNoEvents_OnConnectFinischedEvent e)
 		{
-			if (connectFinisched != null) 
-				connectFinisched(sender, e);
+			if (OnConnectFinisched != null) 
+				OnConnectFinisched(sender, e);
 		}
 		internal void RaiseOnOnConnectFinischedVB(object sender, _IElvoNoEvents_OnConnectFinischedVBEvent e)
 		{
-			if (connectFinischedVB != null) 
-				connectFinischedVB(sender, e);
+			if (OnConnectFinischedVB != null) 
+				OnConnectFinischedVB(sender, e);
 		}
 		#endregion
 	}
