@@ -34,7 +34,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -42,7 +42,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -51,7 +51,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string sourceFilter, object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(sourceFilter, control);
         }
@@ -92,7 +92,7 @@ namespace AxMVVideoSourceControl
 
         internal void RaiseOnSelectedVideoDeviceChanged(object sender, System.EventArgs e)
         {
-            if ((this.SelectedVideoDeviceChanged != null))
+            if (this.SelectedVideoDeviceChanged != null)
                 this.SelectedVideoDeviceChanged(sender, e);
         }
     }

@@ -33,7 +33,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -41,7 +41,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -52,13 +52,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("CurrentPage", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.CurrentPage;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("CurrentPage", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.CurrentPage = value;
             }
@@ -70,35 +70,35 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string filter, object control, int pages)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(filter, control, pages);
         }
         
         public virtual void Apply(bool allPages)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Apply", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Apply(allPages);
         }
         
         public virtual void Activate()
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Activate", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Activate();
         }
         
         public virtual void GetMaxSize(string filter, object control, int pages, out int width, out int height)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("GetMaxSize", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.GetMaxSize(filter, control, pages, out width, out height);
         }
         
         public virtual void ReleasePages()
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("ReleasePages", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.ReleasePages();
         }
@@ -110,7 +110,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxMVFilterPropertyControlEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IMVFilterPropertyControlEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -121,7 +121,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -132,20 +132,20 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IMVFilterPropertyControl)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
 
         internal void RaiseOnOnStatusDirty(object sender, System.EventArgs e)
         {
-            if ((this.OnStatusDirty != null))
+            if (this.OnStatusDirty != null)
                 this.OnStatusDirty(sender, e);
         }
         
         internal void RaiseOnOnStatusValidate(object sender, System.EventArgs e)
         {
-            if ((this.OnStatusValidate != null))
+            if (this.OnStatusValidate != null)
                 this.OnStatusValidate(sender, e);
         }
     }
@@ -175,7 +175,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -183,7 +183,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -194,13 +194,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("FrameInterval", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.FrameInterval;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("FrameInterval", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.FrameInterval = value;
             }
@@ -210,7 +210,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string sourceFilter, object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(sourceFilter, control);
         }
@@ -222,7 +222,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxMVFrameRateComboBoxEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IMVFrameRateComboBoxEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -233,7 +233,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -244,14 +244,14 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IMVFrameRateComboBox)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
 
         internal void RaiseOnSelectedFramerateChanged(object sender, System.EventArgs e)
         {
-            if ((this.SelectedFramerateChanged != null))
+            if (this.SelectedFramerateChanged != null)
                 this.SelectedFramerateChanged(sender, e);
         }
     }
@@ -280,7 +280,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -288,7 +288,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -302,7 +302,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("HWND", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.HWND;
             }
@@ -310,7 +310,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(control);
         }
@@ -322,7 +322,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxMVSeekingSliderEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IMVSeekingSliderEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -333,7 +333,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -344,7 +344,7 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IMVSeekingSlider)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -374,7 +374,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -382,7 +382,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -396,7 +396,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("HWND", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.HWND;
             }
@@ -410,13 +410,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("TabStop", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.TabStop;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("TabStop", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.TabStop = value;
             }
@@ -429,13 +429,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("Caption", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.Caption;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("Caption", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.Caption = value;
             }
@@ -443,7 +443,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string filter, object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(filter, control);
         }
@@ -455,7 +455,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxMVTriggerButtonEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IMVTriggerButtonEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -466,7 +466,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -477,7 +477,7 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IMVTriggerButton)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -508,7 +508,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -516,7 +516,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -527,13 +527,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("OutputPin", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.OutputPin;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("OutputPin", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.OutputPin = value;
             }
@@ -543,7 +543,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string sourceFilter, object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(sourceFilter, control);
         }
@@ -555,7 +555,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxCSelectInputComboBoxEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._ISelectInputComboBoxEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -566,7 +566,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -577,14 +577,14 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.ISelectInputComboBox)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
 
         internal void RaiseOnSelectedInputChanged(object sender, System.EventArgs e)
         {
-            if ((this.SelectedInputChanged != null))
+            if (this.SelectedInputChanged != null)
                 this.SelectedInputChanged(sender, e);
         }
     }
@@ -614,7 +614,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -622,7 +622,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -633,13 +633,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("SelectedFormat", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.SelectedFormat;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("SelectedFormat", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.SelectedFormat = value;
             }
@@ -649,7 +649,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string sourceFilter, object control)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(sourceFilter, control);
         }
@@ -661,7 +661,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxCVideoFormatComboBoxEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IVideoFormatComboBoxEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -672,7 +672,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -683,14 +683,14 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IVideoFormatComboBox)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
 
         internal void RaiseOnSelectedVideoFormatChanged(object sender, System.EventArgs e)
         {
-            if ((this.SelectedVideoFormatChanged != null))
+            if (this.SelectedVideoFormatChanged != null)
                 this.SelectedVideoFormatChanged(sender, e);
         }
     }
@@ -720,7 +720,7 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx != null && PropsValid()))
+                if (ocx != null && PropsValid())
                     return ocx.Enabled;
                 else
                     return base.Enabled;
@@ -728,7 +728,7 @@ namespace AxMVVideoSourceControl
             set
             {
                 base.Enabled = value;
-                if ((ocx != null))
+                if (ocx != null)
                     ocx.Enabled = value;
             }
         }
@@ -739,13 +739,13 @@ namespace AxMVVideoSourceControl
         {
             get
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("SelectedSize", AxHost.ActiveXInvokeKind.PropertyGet);
                 return ocx.SelectedSize;
             }
             set
             {
-                if ((ocx == null))
+                if (ocx == null)
                     throw new AxHost.InvalidActiveXStateException("SelectedSize", AxHost.ActiveXInvokeKind.PropertySet);
                 ocx.SelectedSize = value;
             }
@@ -755,7 +755,7 @@ namespace AxMVVideoSourceControl
 
         public virtual void Init(string sourceFilter, object control, int format)
         {
-            if ((ocx == null))
+            if (ocx == null)
                 throw new AxHost.InvalidActiveXStateException("Init", AxHost.ActiveXInvokeKind.MethodInvoke);
             ocx.Init(sourceFilter, control, format);
         }
@@ -767,7 +767,7 @@ namespace AxMVVideoSourceControl
                 eventMulticaster = new AxCVideoSizeComboBoxEventMulticaster(this);
                 cookie = new AxHost.ConnectionPointCookie(ocx, eventMulticaster, typeof(MVVideoSourceControl._IVideoSizeComboBoxEvents));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -778,7 +778,7 @@ namespace AxMVVideoSourceControl
             {
                 cookie.Disconnect();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
@@ -789,14 +789,14 @@ namespace AxMVVideoSourceControl
             {
                 ocx = ((MVVideoSourceControl.IVideoSizeComboBox)(this.GetOcx()));
             }
-            catch (Exception ex)
+            catch (Exception)
             {
             }
         }
 
         internal void RaiseOnSelectedVideoSizeChanged(object sender, System.EventArgs e)
         {
-            if ((this.SelectedVideoSizeChanged != null))
+            if (this.SelectedVideoSizeChanged != null)
                 this.SelectedVideoSizeChanged(sender, e);
         }
     }
