@@ -37,7 +37,7 @@ namespace MVVideoSourceControl
         
         public void OnStatusDirty()
         {
-            if ((this.m_OnStatusDirtyDelegate != null))
+            if (this.m_OnStatusDirtyDelegate != null)
             {
                 this.m_OnStatusDirtyDelegate();
             }
@@ -45,7 +45,7 @@ namespace MVVideoSourceControl
         
         public void OnStatusValidate()
         {
-            if ((this.m_OnStatusValidateDelegate != null))
+            if (this.m_OnStatusValidateDelegate != null)
             {
                 this.m_OnStatusValidateDelegate();
             }
@@ -69,7 +69,7 @@ namespace MVVideoSourceControl
         
         public void SelectedInputChanged()
         {
-            if ((this.m_SelectedInputChangedDelegate != null))
+            if (this.m_SelectedInputChangedDelegate != null)
             {
                 this.m_SelectedInputChangedDelegate();
             }
@@ -93,7 +93,7 @@ namespace MVVideoSourceControl
         
         public void SelectedVideoFormatChanged()
         {
-            if ((this.m_SelectedVideoFormatChangedDelegate != null))
+            if (this.m_SelectedVideoFormatChangedDelegate != null)
             {
                 this.m_SelectedVideoFormatChangedDelegate();
             }
@@ -117,7 +117,7 @@ namespace MVVideoSourceControl
         
         public void SelectedVideoSizeChanged()
         {
-            if ((this.m_SelectedVideoSizeChangedDelegate != null))
+            if (this.m_SelectedVideoSizeChangedDelegate != null)
             {
                 this.m_SelectedVideoSizeChangedDelegate();
             }
@@ -154,7 +154,7 @@ namespace MVVideoSourceControl
         
         public void SelectedVideoDeviceChanged()
         {
-            if ((this.m_SelectedVideoDeviceChangedDelegate != null))
+            if (this.m_SelectedVideoDeviceChangedDelegate != null)
             {
                 this.m_SelectedVideoDeviceChangedDelegate();
             }
@@ -178,7 +178,7 @@ namespace MVVideoSourceControl
         
         public void SelectedFramerateChanged()
         {
-            if ((this.m_SelectedFramerateChangedDelegate != null))
+            if (this.m_SelectedFramerateChangedDelegate != null)
             {
                 this.m_SelectedFramerateChangedDelegate();
             }
