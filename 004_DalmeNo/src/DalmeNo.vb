@@ -62,7 +62,7 @@ Public Class DalmeNo
         End Set
     End Property
 
-    Public ReadOnly Property DeviceCont() As Integer
+    Public ReadOnly Property DeviceCount() As Integer
         Get
             Return Me.iDeviceCount
         End Get
@@ -107,7 +107,7 @@ Public Class DalmeNo
             If FT_Status <> FT_OK Then
                 Return False
             End If
-            iDeviceCount = lngDevCount.ToString()
+            iDeviceCount = lngDevCount
 
             ' The native call fills a buffer of this size, so it must be sized before the call.
             strDevice = Space$(16)
