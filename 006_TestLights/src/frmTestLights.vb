@@ -4,7 +4,7 @@ Public Class frmTestLights
 
     Public Function LightsONTest() As Boolean
         Dim SteribarSensor As Assembly = Nothing, SteribarType As Type = Nothing
-        Dim SensorInstance As Object = Nothing, LightsON As String = ""
+        Dim SensorInstance As Object = Nothing
         Dim Answer As DialogResult
         Try
             SteribarSensor = Assembly.LoadFrom(Application.StartupPath + "\DalmeNo.dll")
