@@ -91,19 +91,18 @@ Public Class Form1
     End Sub
 
     Private Sub CheckLightsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCheckLights.Click
-        Dim assemblyPath As Assembly = Nothing ' Assembly to load dynamically          
+        Dim objAssembly As Assembly = Nothing ' Assembly to load dynamically          
         Dim objFloatingForm As Object = Nothing ' Form to load from the assembly  
         Dim objExportClass As Type = Nothing ' Class in assembly which exposes form     
-        Dim results As String = ""
 
         Try
             ' Form1 is not under Option Strict, so the members used on objFloatingForm below are
             ' bound at run time. A missing file, type or member ends up in the Catch and is shown
             ' as a message.
-            assemblyPath = Assembly.LoadFrom(Application.StartupPath & "\TestLights.exe")
+            objAssembly = Assembly.LoadFrom(Application.StartupPath & "\TestLights.exe")
 
             ' Get the Form class from the assembly          
-            objExportClass = assemblyPath.GetType("TestLights.frmTestLights")
+            objExportClass = objAssembly.GetType("TestLights.frmTestLights")
 
             ' Create an instance  
             objFloatingForm = Activator.CreateInstance(objExportClass)
@@ -138,14 +137,14 @@ Public Class Form1
     Private Sub mnuRunTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRunTest.Click
         Dim bDevice As Boolean
 
-        Dim dFile As DirectoryInfo
-        Dim dConfigFile As DirectoryInfo
+        Dim dAppDirectory As DirectoryInfo
+        Dim dConfigDirectory As DirectoryInfo
         Dim fFile As FileInfo
 
         Dim sPath As String
         Dim sResult As String
         Dim sResult2 As String
-        Dim sProgramFiles As String = Nothing
+        Dim sSystemDirectory As String = Nothing
 
         Dim fRAM As Single
         ' DoEvents below pumps messages while the run is on the UI thread, so the menu item is
@@ -194,10 +193,9 @@ Public Class Form1
         oReport.WriteToFile("Windows Directory", oDevices.GetSystemProperty("WindowsDirectory", "OperatingSystem"))
 
         'System Dir
-        sProgramFiles = oDevices.GetSystemProperty("SystemDirectory", "OperatingSystem")
-        ' sProgramFiles holds the system directory, and every component version below is looked up
-        ' in it.
-        oReport.WriteToFile("System Directory", sProgramFiles)
+        sSystemDirectory = oDevices.GetSystemProperty("SystemDirectory", "OperatingSystem")
+        ' Every component version below is looked up in the system directory.
+        oReport.WriteToFile("System Directory", sSystemDirectory)
 
         'Free Memory
         oReport.WriteToFile("Free Physical Memory", oDevices.GetSystemProperty("FreePhysicalMemory", "OperatingSystem"))
@@ -220,87 +218,87 @@ Public Class Form1
         oReport.WriteToFile("SECTION - Installed Components", Nothing)
         oReport.WriteToFile(Nothing, Nothing)
 
-        Dim osVersion As Version
+        Dim frameworkVersion As Version
         'Get Version
-        osVersion = System.Environment.Version
+        frameworkVersion = System.Environment.Version
 
         ' .NET Version
-        oReport.WriteToFile("NET Framework Version", osVersion.Major.ToString & "." & osVersion.Minor.ToString & "." & osVersion.Build.ToString)
+        oReport.WriteToFile("NET Framework Version", frameworkVersion.Major.ToString & "." & frameworkVersion.Minor.ToString & "." & frameworkVersion.Build.ToString)
 
         ' Products
         oReport.WriteToFile("ODBC Driver", oDevices.GetProducts("Microsoft ODBC .NET Data Provider"))
 
         ' Vsport
-        oReport.WriteToFile("Virtual Port", oDevices.GetFileVersion(sProgramFiles & "\vsport.dll"))
+        oReport.WriteToFile("Virtual Port", oDevices.GetFileVersion(sSystemDirectory & "\vsport.dll"))
 
         'Smart
-        oReport.WriteToFile("Smart Control", oDevices.GetFileVersion(sProgramFiles & "\elvono.dll"))
+        oReport.WriteToFile("Smart Control", oDevices.GetFileVersion(sSystemDirectory & "\elvono.dll"))
 
         'Decoder
-        oReport.WriteToFile("Decoder", oDevices.GetFileVersion(sProgramFiles & "\barcodedecoderex.dll"))
+        oReport.WriteToFile("Decoder", oDevices.GetFileVersion(sSystemDirectory & "\barcodedecoderex.dll"))
 
         'Util
-        oReport.WriteToFile("Util", oDevices.GetFileVersion(sProgramFiles & "\mvutil.dll"))
+        oReport.WriteToFile("Util", oDevices.GetFileVersion(sSystemDirectory & "\mvutil.dll"))
 
         'Proppages
-        oReport.WriteToFile("Proppages", oDevices.GetFileVersion(sProgramFiles & "\Proppages.ax"))
+        oReport.WriteToFile("Proppages", oDevices.GetFileVersion(sSystemDirectory & "\Proppages.ax"))
 
         'Linear
-        oReport.WriteToFile("Linear", oDevices.GetFileVersion(sProgramFiles & "\linfilter.ax"))
+        oReport.WriteToFile("Linear", oDevices.GetFileVersion(sSystemDirectory & "\linfilter.ax"))
 
         'LookUp
-        oReport.WriteToFile("LookUp", oDevices.GetFileVersion(sProgramFiles & "\LookUpTable.ax"))
+        oReport.WriteToFile("LookUp", oDevices.GetFileVersion(sSystemDirectory & "\LookUpTable.ax"))
 
         'Crop
-        oReport.WriteToFile("Crop", oDevices.GetFileVersion(sProgramFiles & "\Crop.ax"))
+        oReport.WriteToFile("Crop", oDevices.GetFileVersion(sSystemDirectory & "\Crop.ax"))
 
         'ABS
-        oReport.WriteToFile("ABS Camera Source", oDevices.GetFileVersion(sProgramFiles & "\ABSCameraSourceUK3000.ax"))
+        oReport.WriteToFile("ABS Camera Source", oDevices.GetFileVersion(sSystemDirectory & "\ABSCameraSourceUK3000.ax"))
 
         'Demo
-        oReport.WriteToFile("Demo Source", oDevices.GetFileVersion(sProgramFiles & "\DemoSource.ax"))
+        oReport.WriteToFile("Demo Source", oDevices.GetFileVersion(sSystemDirectory & "\DemoSource.ax"))
 
         'Filter SDK
-        oReport.WriteToFile("Filter SDK", oDevices.GetFileVersion(sProgramFiles & "\FilterSDK.ax"))
+        oReport.WriteToFile("Filter SDK", oDevices.GetFileVersion(sSystemDirectory & "\FilterSDK.ax"))
 
         'Gray
-        oReport.WriteToFile("ColourGray", oDevices.GetFileVersion(sProgramFiles & "\Gray.ax"))
+        oReport.WriteToFile("ColourGray", oDevices.GetFileVersion(sSystemDirectory & "\Gray.ax"))
 
         'YUVToRGB
-        oReport.WriteToFile("YUVToRGB", oDevices.GetFileVersion(sProgramFiles & "\YUVToRGB.ax"))
+        oReport.WriteToFile("YUVToRGB", oDevices.GetFileVersion(sSystemDirectory & "\YUVToRGB.ax"))
 
         'kswdmcap
-        oReport.WriteToFile("kswdmcap", oDevices.GetFileVersion(sProgramFiles & "\kswdmcap.ax"))
+        oReport.WriteToFile("kswdmcap", oDevices.GetFileVersion(sSystemDirectory & "\kswdmcap.ax"))
 
         'BayerToGray
-        oReport.WriteToFile("BayerToGray", oDevices.GetFileVersion(sProgramFiles & "\BayerToGray.ax"))
+        oReport.WriteToFile("BayerToGray", oDevices.GetFileVersion(sSystemDirectory & "\BayerToGray.ax"))
 
         'BayerToRGB
-        oReport.WriteToFile("BayerToRGB", oDevices.GetFileVersion(sProgramFiles & "\BayerToRGB.ax"))
+        oReport.WriteToFile("BayerToRGB", oDevices.GetFileVersion(sSystemDirectory & "\BayerToRGB.ax"))
 
         'VideoSource
-        oReport.WriteToFile("VideoSource", oDevices.GetFileVersion(sProgramFiles & "\MVVideoSourceControl.dll"))
+        oReport.WriteToFile("VideoSource", oDevices.GetFileVersion(sSystemDirectory & "\MVVideoSourceControl.dll"))
 
         'ColorSpaceConverter
-        oReport.WriteToFile("ColourSpace", oDevices.GetFileVersion(sProgramFiles & "\ColorSpaceConverter.ax"))
+        oReport.WriteToFile("ColourSpace", oDevices.GetFileVersion(sSystemDirectory & "\ColorSpaceConverter.ax"))
 
         'MVExtendedVideoSourceControl
-        oReport.WriteToFile("ExtendedVideo", oDevices.GetFileVersion(sProgramFiles & "\MVExtendedVideoSourceControl.dll"))
+        oReport.WriteToFile("ExtendedVideo", oDevices.GetFileVersion(sSystemDirectory & "\MVExtendedVideoSourceControl.dll"))
 
         'MVVMRWrapper
-        oReport.WriteToFile("VMRWrapper", oDevices.GetFileVersion(sProgramFiles & "\MVVMRWrapper.dll"))
+        oReport.WriteToFile("VMRWrapper", oDevices.GetFileVersion(sSystemDirectory & "\MVVMRWrapper.dll"))
 
         'MVIOControls
-        oReport.WriteToFile("IOControls", oDevices.GetFileVersion(sProgramFiles & "\MVIOControls.dll"))
+        oReport.WriteToFile("IOControls", oDevices.GetFileVersion(sSystemDirectory & "\MVIOControls.dll"))
 
         'MVVMRWrapper
-        oReport.WriteToFile("VMRWrapper", oDevices.GetFileVersion(sProgramFiles & "\MVVMRWrapper.dll"))
+        oReport.WriteToFile("VMRWrapper", oDevices.GetFileVersion(sSystemDirectory & "\MVVMRWrapper.dll"))
 
         'MVTriggerSource
-        oReport.WriteToFile("Trigger", oDevices.GetFileVersion(sProgramFiles & "\MVTriggerSource.ax"))
+        oReport.WriteToFile("Trigger", oDevices.GetFileVersion(sSystemDirectory & "\MVTriggerSource.ax"))
 
         'Grabber
-        oReport.WriteToFile("Grabber", oDevices.GetFileVersion(sProgramFiles & "\Grabber.ax"))
+        oReport.WriteToFile("Grabber", oDevices.GetFileVersion(sSystemDirectory & "\Grabber.ax"))
 
 
         bar1.Text = "Checking Licence..."
@@ -329,10 +327,10 @@ Public Class Form1
         oReport.WriteToFile("SECTION - Application Directory", Nothing)
         oReport.WriteToFile(Nothing, Nothing)
         sPath = "\Brimerel\Brimerel VisionMate 96 V3"
-        dFile = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & sPath)
-        If dFile.Exists Then
+        dAppDirectory = New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & sPath)
+        If dAppDirectory.Exists Then
             ' GetFiles lists files in this folder only, not in subfolders.
-            For Each fFile In dFile.GetFiles("*.*")
+            For Each fFile In dAppDirectory.GetFiles("*.*")
                 oReport.WriteToFile(fFile.Name, oDevices.GetFileVersion(fFile.FullName))
             Next
         Else
@@ -345,9 +343,9 @@ Public Class Form1
             ' sPath now holds the V2 path, and the config check below uses it whether or not this
             ' folder exists.
             sPath = "\Brimerel\Brimerel SmartScan 96"
-            Dim dFileOLD As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & sPath)
-            If dFileOLD.Exists Then
-                For Each fFile In dFileOLD.GetFiles("*.*")
+            Dim dAppDirectoryOld As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & sPath)
+            If dAppDirectoryOld.Exists Then
+                For Each fFile In dAppDirectoryOld.GetFiles("*.*")
                     oReport.WriteToFile(fFile.Name, oDevices.GetFileVersion(fFile.FullName))
                 Next
 
@@ -361,9 +359,9 @@ Public Class Form1
         oReport.WriteToFile("SECTION - Config Directory", Nothing)
         oReport.WriteToFile(Nothing, Nothing)
         'Config
-        dConfigFile = New DirectoryInfo((Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) & sPath & "\Config")
-        If dConfigFile.Exists Then
-            For Each fFile In dConfigFile.GetFiles("*.*")
+        dConfigDirectory = New DirectoryInfo((Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) & sPath & "\Config")
+        If dConfigDirectory.Exists Then
+            For Each fFile In dConfigDirectory.GetFiles("*.*")
                 oReport.WriteToFile(fFile.Name, "")
             Next
         Else
@@ -417,10 +415,10 @@ Public Class Form1
         Dim readFile As StreamReader
         Dim readConfFile As StreamReader
 
-        ' dFile is always the V3 directory, so config file contents are written only for a V3
+        ' dAppDirectory is always the V3 directory, so config file contents are written only for a V3
         ' install, never from the V2 folder.
-        If dFile.Exists Then
-            For Each fFile In dFile.GetFiles("*.xml")
+        If dAppDirectory.Exists Then
+            For Each fFile In dAppDirectory.GetFiles("*.xml")
                 readFile = New StreamReader(fFile.FullName)
                 Dim FileText As String = readFile.ReadToEnd
                 oReport.WriteToFile(Nothing, Nothing)
@@ -431,7 +429,7 @@ Public Class Form1
                 readFile = Nothing
             Next
 
-            For Each fFile In dFile.GetFiles("*.config")
+            For Each fFile In dAppDirectory.GetFiles("*.config")
                 readConfFile = New StreamReader(fFile.FullName)
                 Dim FileText As String = readConfFile.ReadToEnd
                 oReport.WriteToFile(Nothing, Nothing)

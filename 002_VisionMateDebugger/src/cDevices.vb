@@ -22,8 +22,8 @@ Public Class cDevices
         Dim iCounter As Integer
         Try
 
-            Dim O As New Management.ManagementObjectSearcher("Select * from Win32_PNPEntity")
-            Dim oOC As ManagementObjectCollection = O.Get
+            Dim oSearcher As New Management.ManagementObjectSearcher("Select * from Win32_PNPEntity")
+            Dim oOC As ManagementObjectCollection = oSearcher.Get
             ' Sized up front, so rows for devices whose read throws stay Nothing at the end; 120
             ' devices with 2 failures leave rows 118 and 119 empty.
             Dim sInfo(oOC.Count - 1, 1) As String
@@ -108,14 +108,14 @@ Public Class cDevices
             If Not System.Text.RegularExpressions.Regex.IsMatch(sSection, "^[A-Za-z0-9_]+$") Then
                 Return "Not Available"
             End If
-            Dim O As New Management.ManagementObjectSearcher("Select * from Win32_" + sSection)
-            Dim oOC As ManagementObjectCollection = O.Get
+            Dim oSearcher As New Management.ManagementObjectSearcher("Select * from Win32_" + sSection)
+            Dim oOC As ManagementObjectCollection = oSearcher.Get
             Dim sReturn As String = "Not Available"
-            For Each oDeviceController As Management.ManagementObject In oOC
-                If Not oDeviceController.Item(sSubEntry) Is Nothing Then
+            For Each oItem As Management.ManagementObject In oOC
+                If Not oItem.Item(sSubEntry) Is Nothing Then
                     ' Later instances overwrite earlier ones, so the last non-null value is
                     ' returned.
-                    sReturn = oDeviceController.Item(sSubEntry)
+                    sReturn = oItem.Item(sSubEntry)
                 End If
             Next
             Return sReturn
@@ -126,15 +126,15 @@ Public Class cDevices
     End Function
     Public Function GetProducts(ByVal sProductName As String) As String
         Try
-            Dim O As New Management.ManagementObjectSearcher("Select * from Win32_Product")
-            Dim oOC As ManagementObjectCollection = O.Get
+            Dim oSearcher As New Management.ManagementObjectSearcher("Select * from Win32_Product")
+            Dim oOC As ManagementObjectCollection = oSearcher.Get
             Dim sReturn As String = "Not Available"
-            For Each oDeviceController As Management.ManagementObject In oOC
-                Console.WriteLine("Caption " & oDeviceController.Item("Caption"))
+            For Each oItem As Management.ManagementObject In oOC
+                Console.WriteLine("Caption " & oItem.Item("Caption"))
                 ' Stops at the first product whose caption contains sProductName.
-                If InStr(oDeviceController.Item("Caption"), sProductName) <> 0 Then
-                    Console.WriteLine(oDeviceController.Item("Caption"))
-                    sReturn = oDeviceController.Item("Version")
+                If InStr(oItem.Item("Caption"), sProductName) <> 0 Then
+                    Console.WriteLine(oItem.Item("Caption"))
+                    sReturn = oItem.Item("Version")
                     Exit For
                 End If
             Next
