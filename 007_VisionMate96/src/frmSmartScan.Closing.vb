@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports VisionMate_96.Module1
-Imports VisionMate_96.cConfig
 Imports System.Runtime.InteropServices
 Imports DalmeNo
 

@@ -1,13 +1,11 @@
 Option Strict Off
 Option Explicit On
 
-Imports MVTableSmartDevice3
 Imports System.Diagnostics
 Imports System.Drawing
 Imports System.Drawing.Text
 Imports GemBox.Spreadsheet
 Imports System.Management
-Imports SteribarCodeReader
 Imports System.Runtime.InteropServices
 Imports System.Runtime.Remoting
 Imports Microsoft.VisualBasic

@@ -1,7 +1,6 @@
 Imports System.Drawing.Printing
 Imports System.Text
 Imports Microsoft.Win32
-Imports ABS.Decoder
 Imports System.DateTime
 Imports VisionMate_96.Module1
 Imports System.Runtime.InteropServices
@@ -12,7 +11,6 @@ Imports System.Reflection
 Imports System.Management
 Imports DalmeNo
 Imports Microsoft.Data.Odbc
-Imports VisionMate_96.frmSmartScan.TubeIndex
 
 
 Partial Public Class frmSmartScan

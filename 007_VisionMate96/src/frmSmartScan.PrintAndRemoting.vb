@@ -2,11 +2,9 @@ Imports System.Threading
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Drawing.Printing
-Imports VisionMate_96.SmartScan
 Imports MVGrabber
 Imports ElvoNo
 Imports System.Runtime.InteropServices.Marshal
-Imports Steribar
 Imports System.Data.SqlClient
 
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports mvcc196b.MVUtils
 Imports ElvoNo
 Imports MVVideoSourceControl
 Imports SteribarDecoder
