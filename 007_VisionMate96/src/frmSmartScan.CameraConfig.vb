@@ -4,10 +4,6 @@ Imports GemBox.Spreadsheet
 Partial Public Class frmSmartScan
     Inherits System.Windows.Forms.Form
 
-#Region "Global Variables"
-
-#End Region
-
     ''' <summary>
     ''' Runs on every edit in the camera property grid, whatever property changed and even if the
     ''' new value equals the old one. It only enables the load controls and never disables them.

@@ -11,26 +11,6 @@ Imports System.Threading
 Partial Public Class frmSmartScan
     Inherits System.Windows.Forms.Form
 
-#Region "Declarations"
-
-#End Region
-
-#Region "1D Barcode Reader"
-#Region "Menus"
-#End Region
-
-#Region "Export"
-#Region "Form & Controls"
-#End Region
-#End Region
-
-#End Region
-#Region "TCP/IP Server"
-#End Region
-#Region "VisionMate 96"
-#Region "Form & Controls"
-#End Region
-#End Region
 #Region "Methods"
 #Region "Form Admin"
     Private Sub mnuExportXL_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExportXL.CheckStateChanged

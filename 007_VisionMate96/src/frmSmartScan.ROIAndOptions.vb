@@ -636,8 +636,4 @@ Partial Public Class frmSmartScan
 
 	End Sub
 
-#Region " Windows Designer Stuff "
-
-#End Region
-
 End Class

@@ -4,14 +4,6 @@ Imports GemBox.Spreadsheet
 Partial Public Class frmSmartScan
     Inherits System.Windows.Forms.Form
 
-#Region " Global Classes "
-
-#End Region
-
-#Region " Global Declarations "
-
-#End Region
-
 #Region " Smart Scanning Finished "
 
     Private Sub timFinished_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timFinished.Tick

@@ -158,20 +158,6 @@ Partial Public Class frmSmartScan
 
 #End Region
 
-#Region "Callback for each Complete Scan"
-
-
-#End Region
-
-#Region "TCP Server Declarations"
-#End Region
-
-#Region "1D Declarations"
-#End Region
-
-#Region "QC Callback Declaration"
-#End Region
-
 #Region "User Declarations"
     Dim oUsers As cUsers
     Dim sTCPMessage As String
