@@ -328,10 +328,10 @@ Public Property DataLayout() As String
     Private blScanIncludeCellTitles As Boolean = True
 
     ' Variablles to hold the values for scan info
-    Private iScanExptdTubes As String = "0"
-    Private iScanNumReads As String = "0"
-    Private iScanNoReads As String = "0"
-    Private iScanNoTubes As String = "0"
+    Private sScanExptdTubes As String = "0"
+    Private sScanNumReads As String = "0"
+    Private sScanNoReads As String = "0"
+    Private sScanNoTubes As String = "0"
     Private sScanRackType As String = ""
     Private sScanDecodeTime As String = "0"
 
@@ -424,25 +424,25 @@ Public Property DataLayout() As String
 
     Public WriteOnly Property ScanExptdTubes() As String
         Set(ByVal Value As String)
-            iScanExptdTubes = Value
+            sScanExptdTubes = Value
         End Set
     End Property
 
     Public WriteOnly Property ScanNumOfReads() As String
         Set(ByVal Value As String)
-            iScanNumReads = Value
+            sScanNumReads = Value
         End Set
     End Property
 
     Public WriteOnly Property ScanNoReads() As String
         Set(ByVal Value As String)
-            iScanNoReads = Value
+            sScanNoReads = Value
         End Set
     End Property
 
     Public WriteOnly Property ScanNoTubes() As String
         Set(ByVal Value As String)
-            iScanNoTubes = Value
+            sScanNoTubes = Value
         End Set
     End Property
 
@@ -583,7 +583,7 @@ Public Property DataLayout() As String
                 xlBook.LoadXls(sFullFileName)
                 ' Added under a placeholder name and renamed once a free name is found.
                 xlSheet = xlBook.Worksheets.Add("TempSheetName")
-                Dim blSheetExists As Boolean = False
+                Dim blNameIsFree As Boolean = False
                 Dim ii As Integer = 1
 
                 ' On a clash the counter is appended to the base name, not to the previous try.
@@ -592,8 +592,8 @@ Public Property DataLayout() As String
                 Dim sWorkSheetName As String = sName
                 ' Check all worksheets, and see if there is already a sheet with the same name
                 ' If so, change name of our new sheet and repeat the check.
-                Do While (Not blSheetExists)
-                    blSheetExists = True
+                Do While (Not blNameIsFree)
+                    blNameIsFree = True
                     ' The For Each reuses xlSheet as its loop variable. When a full pass finds no
                     ' clash, xlSheet is left on the last sheet in the collection, which is the one
                     ' just added above. The rename below relies on that.
@@ -601,7 +601,7 @@ Public Property DataLayout() As String
                         If xlSheet.Name = sWorkSheetName Then
                             sWorkSheetName = sName & ii.ToString
                             ii = ii + 1
-                            blSheetExists = False
+                            blNameIsFree = False
                             Exit For
                         End If
                     Next
@@ -620,12 +620,12 @@ Public Property DataLayout() As String
                 xlSheet = xlBook.Worksheets.Add(sName)
             End If
 
-            Dim sii As Integer
-            Dim rr As Integer
+            Dim iCol As Integer
+            Dim iRow As Integer
             Dim iStartRow As Integer
             Dim iStartCol As Integer
-            sii = 0
-            rr = 0
+            iCol = 0
+            iRow = 0
             ' GemBox rows and columns here are zero-based, hence the "- 1" on every row taken from
             ' StartRow. StartRow must parse as an integer, or CType throws.
             iStartRow = CType(Me.sStartRow, Integer)
@@ -636,8 +636,8 @@ Public Property DataLayout() As String
 
             ' RackData must be set before SendRack. These are upper bounds, not lengths: a 12 by 8
             ' array gives 11 and 7.
-            Dim sBtoX As Integer = sRackData.GetUpperBound(0)
-            Dim sB1toX As Integer = sRackData.GetUpperBound(1)
+            Dim iLastCol As Integer = sRackData.GetUpperBound(0)
+            Dim iLastRow As Integer = sRackData.GetUpperBound(1)
 
             ' These strings must match the DataLayout list in GetStandardValues exactly. "Row
             ' Layout" has no branch of its own and falls to the final Else.
@@ -650,26 +650,26 @@ Public Property DataLayout() As String
                     xlSheet.Cells(CInt(CDbl(sSpecifiedRow) - 1), Asc(sSpecifiedCol) - 65).Value = sRackID
                 End If
 
-                For sii = 0 To sBtoX
-                    For rr = 0 To sB1toX
-                        ' The second index is read in reverse, so rr = 0 takes its highest
+                For iCol = 0 To iLastCol
+                    For iRow = 0 To iLastRow
+                        ' The second index is read in reverse, so iRow = 0 takes its highest
                         ' element. In this layout the first index runs down the rows and the
                         ' second across, the transpose of the formatted layout. A value of "Empty"
                         ' leaves the cell blank, but it still gets grey font below.
-                        If sRackData(sii, sB1toX - rr) = "Empty" = False Then
-                            xlSheet.Cells(sii + iStartRow - 1, rr + iStartCol).Value = sRackData(sii, sB1toX - rr)
+                        If sRackData(iCol, iLastRow - iRow) = "Empty" = False Then
+                            xlSheet.Cells(iCol + iStartRow - 1, iRow + iStartCol).Value = sRackData(iCol, iLastRow - iRow)
                         End If
 
                         ' Colours depend on exact matches with sNoTubeText and sNoReadText, which
                         ' must equal the text the caller puts into RackData.
-                        If sRackData(sii, sB1toX - rr) = sNoTubeText Then
-                            xlSheet.Cells(sii + iStartRow - 1, rr + iStartCol).Style.Font.Color = Color.Red
-                        ElseIf sRackData(sii, sB1toX - rr) = sNoReadText Then
-                            xlSheet.Cells(sii + iStartRow - 1, rr + iStartCol).Style.Font.Color = Color.Orange
-                        ElseIf sRackData(sii, sB1toX - rr) = "Empty" Then
-                            xlSheet.Cells(sii + iStartRow - 1, rr + iStartCol).Style.Font.Color = Color.Gray
+                        If sRackData(iCol, iLastRow - iRow) = sNoTubeText Then
+                            xlSheet.Cells(iCol + iStartRow - 1, iRow + iStartCol).Style.Font.Color = Color.Red
+                        ElseIf sRackData(iCol, iLastRow - iRow) = sNoReadText Then
+                            xlSheet.Cells(iCol + iStartRow - 1, iRow + iStartCol).Style.Font.Color = Color.Orange
+                        ElseIf sRackData(iCol, iLastRow - iRow) = "Empty" Then
+                            xlSheet.Cells(iCol + iStartRow - 1, iRow + iStartCol).Style.Font.Color = Color.Gray
                         Else
-                            xlSheet.Cells(sii + iStartRow - 1, rr + iStartCol).Style.Font.Color = Color.Black
+                            xlSheet.Cells(iCol + iStartRow - 1, iRow + iStartCol).Style.Font.Color = Color.Black
                         End If
 
                     Next
@@ -684,49 +684,49 @@ Public Property DataLayout() As String
                 xlStyle = New GemBox.Spreadsheet.CellStyle()
 
                 ' Write the Row names
-                If CType(iStartCol, Integer) > 0 And CDbl(StartRow) > 0 Then
-                    For rr = 0 To sB1toX
-                        xlSheet.Cells(iStartRow + rr - 1, iStartCol - 1).Value = Chr(rr + 65).ToString
-                        xlSheet.Cells(iStartRow + rr - 1, iStartCol - 1).Style.Font.Color = Color.Blue
-                        xlSheet.Cells(iStartRow + rr - 1, iStartCol - 1).Style.Font.Weight = 700
+                If iStartCol > 0 And CDbl(StartRow) > 0 Then
+                    For iRow = 0 To iLastRow
+                        xlSheet.Cells(iStartRow + iRow - 1, iStartCol - 1).Value = Chr(iRow + 65).ToString
+                        xlSheet.Cells(iStartRow + iRow - 1, iStartCol - 1).Style.Font.Color = Color.Blue
+                        xlSheet.Cells(iStartRow + iRow - 1, iStartCol - 1).Style.Font.Weight = 700
                     Next
                 End If
 
                 ' Write Column Headers in the destination spreadsheet
                 If iStartRow > 1 Then
-                    For sii = 0 To sBtoX
-                        xlSheet.Cells(iStartRow - 2, sii + iStartCol).Value = sii + 1
-                        xlSheet.Cells(iStartRow - 2, sii + iStartCol).Style.Font.Color = Color.Blue
-                        xlSheet.Cells(iStartRow - 2, sii + iStartCol).Style.Font.Weight = 700
+                    For iCol = 0 To iLastCol
+                        xlSheet.Cells(iStartRow - 2, iCol + iStartCol).Value = iCol + 1
+                        xlSheet.Cells(iStartRow - 2, iCol + iStartCol).Style.Font.Color = Color.Blue
+                        xlSheet.Cells(iStartRow - 2, iCol + iStartCol).Style.Font.Weight = 700
                     Next
                 End If
 
                 ' Then write the rack data to the destination spreadsheet
-                For sii = 0 To sBtoX
-                    For rr = 0 To sB1toX
-                        Dim t As String
-                        t = GetCellStyle(sRackData(sii, sB1toX - rr))
-                        If t Is Nothing = False Then
+                For iCol = 0 To iLastCol
+                    For iRow = 0 To iLastRow
+                        Dim sNumberFormat As String
+                        sNumberFormat = GetCellStyle(sRackData(iCol, iLastRow - iRow))
+                        If sNumberFormat Is Nothing = False Then
                             Dim cs As New GemBox.Spreadsheet.CellStyle()
-                            cs.NumberFormat = t
+                            cs.NumberFormat = sNumberFormat
                             ' Assigning Style replaces the cell's whole style, so it comes before
                             ' the font colour below. In the other order the colour would be lost.
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Style = cs
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Style = cs
                             cs = Nothing
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = "Empty" = False Then
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Value = sRackData(sii, sB1toX - rr)
+                        If sRackData(iCol, iLastRow - iRow) = "Empty" = False Then
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Value = sRackData(iCol, iLastRow - iRow)
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = sNoTubeText Then
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Style.Font.Color = Color.Red
-                        ElseIf sRackData(sii, sB1toX - rr) = sNoReadText Then
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Style.Font.Color = Color.Orange
-                        ElseIf sRackData(sii, sB1toX - rr) = "Empty" Then
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Style.Font.Color = Color.Gray
+                        If sRackData(iCol, iLastRow - iRow) = sNoTubeText Then
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Style.Font.Color = Color.Red
+                        ElseIf sRackData(iCol, iLastRow - iRow) = sNoReadText Then
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Style.Font.Color = Color.Orange
+                        ElseIf sRackData(iCol, iLastRow - iRow) = "Empty" Then
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Style.Font.Color = Color.Gray
                         Else
-                            xlSheet.Cells(rr + iStartRow - 1, sii + iStartCol).Style.Font.Color = Color.Black
+                            xlSheet.Cells(iRow + iStartRow - 1, iCol + iStartCol).Style.Font.Color = Color.Black
                         End If
 
                     Next
@@ -734,8 +734,8 @@ Public Property DataLayout() As String
             ElseIf sDataLayout = "Column Layout" Then
 
                 ' change the rows so that the readings appear in column format.
-                Dim riW As Integer = iStartRow - 1
-                Dim cr As Integer = 1
+                Dim iSheetRow As Integer = iStartRow - 1
+                Dim iColOffset As Integer = 1
 
                 'write values As Char (E.g "A")
 
@@ -747,73 +747,73 @@ Public Property DataLayout() As String
                 ' index is the outer loop, so the order is A1, B1, C1 and on. Extras fill the next
                 ' columns in a fixed order: location, date, time, rack name, user. A disabled
                 ' extra takes no column, so later ones move left.
-                For sii = 0 To sBtoX
-                    For rr = 0 To sB1toX
-                        Dim t As String
-                        t = GetCellStyle(sRackData(sii, sB1toX - rr))
+                For iCol = 0 To iLastCol
+                    For iRow = 0 To iLastRow
+                        Dim sNumberFormat As String
+                        sNumberFormat = GetCellStyle(sRackData(iCol, iLastRow - iRow))
 
-                        If t Is Nothing = False Then
+                        If sNumberFormat Is Nothing = False Then
                             Dim cs As New GemBox.Spreadsheet.CellStyle()
-                            cs.NumberFormat = t
-                            xlSheet.Cells(riW, iStartCol).Style = cs
+                            cs.NumberFormat = sNumberFormat
+                            xlSheet.Cells(iSheetRow, iStartCol).Style = cs
                             cs = Nothing
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = "Empty" = False Then
-                            xlSheet.Cells(riW, iStartCol).Value = sRackData(sii, sB1toX - rr)
+                        If sRackData(iCol, iLastRow - iRow) = "Empty" = False Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Value = sRackData(iCol, iLastRow - iRow)
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = sNoTubeText Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Red
-                        ElseIf sRackData(sii, sB1toX - rr) = sNoReadText Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Orange
-                        ElseIf sRackData(sii, sB1toX - rr) = "Empty" Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Gray
+                        If sRackData(iCol, iLastRow - iRow) = sNoTubeText Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Red
+                        ElseIf sRackData(iCol, iLastRow - iRow) = sNoReadText Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Orange
+                        ElseIf sRackData(iCol, iLastRow - iRow) = "Empty" Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Gray
                         Else
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Black
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Black
                         End If
 
                         If blSendLocations Then
-                            ' Row letter plus one-based column number. Example: rr = 1, sii = 0
+                            ' Row letter plus one-based column number. Example: iRow = 1, iCol = 0
                             ' gives "B1", matching the formatted layout's labels.
-                            xlSheet.Cells(riW, iStartCol + cr).Value = Chr(rr + 65) & (sii + 1).ToString
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = Chr(iRow + 65) & (iCol + 1).ToString
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddDate Then
                             ' Date and time are read per line, so lines of one export can differ
                             ' if the clock moves on during the loop. They can also differ from
                             ' those in the file name.
-                            xlSheet.Cells(riW, iStartCol + cr).Value = GetDate()
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = GetDate()
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddTime Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = GetTime()
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = GetTime()
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blSendRackNameLine Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = sRackID
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = sRackID
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddUser Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = sUserName
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = sUserName
+                            iColOffset = iColOffset + 1
                         End If
 
-                        riW = riW + 1
-                        ' cr restarts at 1 so each record's extras begin in the column right after
+                        iSheetRow = iSheetRow + 1
+                        ' iColOffset restarts at 1 so each record's extras begin in the column right after
                         ' the code.
-                        cr = 1
+                        iColOffset = 1
 
                     Next
                 Next
             Else
                 ' change the rows so that the readingsteps appear in seperate rows
-                Dim riW As Integer = iStartRow - 1
-                Dim cr As Integer = 1
+                Dim iSheetRow As Integer = iStartRow - 1
+                Dim iColOffset As Integer = 1
 
                 'write values As Char (E.g "A")
 
@@ -823,60 +823,60 @@ Public Property DataLayout() As String
 
                 ' Reached for "Row Layout" and any other layout text. The per-line columns match
                 ' the column layout, but the loops are swapped, so the order is A1, A2, A3 and on.
-                For rr = 0 To sB1toX
-                    For sii = 0 To sBtoX
+                For iRow = 0 To iLastRow
+                    For iCol = 0 To iLastCol
 
 
-                        Dim t As String
-                        t = GetCellStyle(sRackData(sii, sB1toX - rr))
-                        If t Is Nothing = False Then
+                        Dim sNumberFormat As String
+                        sNumberFormat = GetCellStyle(sRackData(iCol, iLastRow - iRow))
+                        If sNumberFormat Is Nothing = False Then
                             Dim cs As New GemBox.Spreadsheet.CellStyle()
-                            cs.NumberFormat = t
-                            xlSheet.Cells(riW, iStartCol).Style = cs
+                            cs.NumberFormat = sNumberFormat
+                            xlSheet.Cells(iSheetRow, iStartCol).Style = cs
                             cs = Nothing
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = "Empty" = False Then
-                            xlSheet.Cells(riW, iStartCol).Value = sRackData(sii, sB1toX - rr)
+                        If sRackData(iCol, iLastRow - iRow) = "Empty" = False Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Value = sRackData(iCol, iLastRow - iRow)
                         End If
 
-                        If sRackData(sii, sB1toX - rr) = sNoTubeText Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Red
-                        ElseIf sRackData(sii, sB1toX - rr) = sNoReadText Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Orange
-                        ElseIf sRackData(sii, sB1toX - rr) = "Empty" Then
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Gray
+                        If sRackData(iCol, iLastRow - iRow) = sNoTubeText Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Red
+                        ElseIf sRackData(iCol, iLastRow - iRow) = sNoReadText Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Orange
+                        ElseIf sRackData(iCol, iLastRow - iRow) = "Empty" Then
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Gray
                         Else
-                            xlSheet.Cells(riW, iStartCol).Style.Font.Color = Color.Black
+                            xlSheet.Cells(iSheetRow, iStartCol).Style.Font.Color = Color.Black
                         End If
 
                         If blSendLocations Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = Chr(rr + 65) & (sii + 1).ToString
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = Chr(iRow + 65) & (iCol + 1).ToString
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddDate Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = GetDate()
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = GetDate()
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddTime Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = GetTime()
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = GetTime()
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blSendRackNameLine Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = sRackID
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = sRackID
+                            iColOffset = iColOffset + 1
                         End If
 
                         If blAddUser Then
-                            xlSheet.Cells(riW, iStartCol + cr).Value = sUserName
-                            cr = cr + 1
+                            xlSheet.Cells(iSheetRow, iStartCol + iColOffset).Value = sUserName
+                            iColOffset = iColOffset + 1
                         End If
 
-                        riW = riW + 1
-                        cr = 1
+                        iSheetRow = iSheetRow + 1
+                        iColOffset = 1
                     Next
                 Next
             End If
@@ -889,7 +889,7 @@ Public Property DataLayout() As String
                 ' that value. These are written after the rack data and overwrite any tube cell at
                 ' the same address.
                 Try
-                    Dim outputData As String = iScanExptdTubes.ToString
+                    Dim outputData As String = sScanExptdTubes
                     If blScanIncludeCellTitles = True Then
                         outputData = "Exptd Tubes: " & outputData
                     End If
@@ -903,7 +903,7 @@ Public Property DataLayout() As String
 
             If ScanNumOfReadsCell <> String.Empty Then
                 Try
-                    Dim outputData As String = iScanNumReads.ToString
+                    Dim outputData As String = sScanNumReads
                     ' With titles on, 96 reads become "Num of Reads: 96". The value is text either
                     ' way.
                     If blScanIncludeCellTitles = True Then
@@ -918,7 +918,7 @@ Public Property DataLayout() As String
             'Add Number of No Reads Value to Number of No Reads Cell location. 
             If ScanNumOfNoReadsCell <> String.Empty Then
                 Try
-                    Dim outputData As String = iScanNoReads.ToString
+                    Dim outputData As String = sScanNoReads
                     If blScanIncludeCellTitles = True Then
                         outputData = "Num of No Reads: " & outputData
                     End If
@@ -931,7 +931,7 @@ Public Property DataLayout() As String
             'Add Number of No Tubes Value to Number of No Tubes Cell location. 
             If ScanNumOfNoTubesCell <> String.Empty Then
                 Try
-                    Dim outputData As String = iScanNoTubes.ToString
+                    Dim outputData As String = sScanNoTubes
                     If blScanIncludeCellTitles = True Then
                         outputData = "Num of No Tubes: " & outputData
                     End If
@@ -945,7 +945,7 @@ Public Property DataLayout() As String
 
             If ScanRackTypeCell <> String.Empty Then
                 Try
-                    Dim outputData As String = sScanRackType.ToString
+                    Dim outputData As String = sScanRackType
                     If blScanIncludeCellTitles = True Then
                         outputData = "Rack Type: " & outputData
                     End If
@@ -958,7 +958,7 @@ Public Property DataLayout() As String
             'Add decode time Value to Decode Time Cell location. 
             If ScanDecodeTimeCell <> String.Empty Then
                 Try
-                    Dim outputData As String = sScanDecodeTime.ToString
+                    Dim outputData As String = sScanDecodeTime
                     If blScanIncludeCellTitles = True Then
                         outputData = "Decode time: " & outputData
                     End If
@@ -1190,10 +1190,10 @@ Public Property DataLayout() As String
                 Return New System.ComponentModel.TypeConverter.StandardValuesCollection(srowSpec)
 
             Case "IfExists"
-                Dim srowSpec(1) As String
-                srowSpec(0) = "Overwrite Workbook"
-                srowSpec(1) = "Add Worksheet to Workbook"
-                Return New System.ComponentModel.TypeConverter.StandardValuesCollection(srowSpec)
+                Dim sIfExistsOptions(1) As String
+                sIfExistsOptions(0) = "Overwrite Workbook"
+                sIfExistsOptions(1) = "Add Worksheet to Workbook"
+                Return New System.ComponentModel.TypeConverter.StandardValuesCollection(sIfExistsOptions)
 
             Case Else
                 ' A property with no list of its own gets two "NULL" entries.
