@@ -88,9 +88,7 @@ Public Class cCSV
     Public Property Extension() As String
 
         Get
-            Dim sTemp As String
-            sTemp = sExtension
-            Return sTemp
+            Return sExtension
 
         End Get
 
@@ -106,9 +104,7 @@ Public Class cCSV
     Public Property Directory() As String
 
         Get
-            Dim sTemp As String
-            sTemp = sDirectory
-            Return sTemp
+            Return sDirectory
 
         End Get
 
@@ -177,9 +173,7 @@ Public Property FileNamePrefix() As String
 
         Get
 
-            Dim sTemp As String
-            sTemp = sFilename
-            Return sTemp
+            Return sFilename
 
         End Get
 
@@ -210,9 +204,7 @@ Public Property FileNamePrefix() As String
     Public Property SendLocations() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blSendLocations
-            Return bTemp
+            Return blSendLocations
         End Get
 
         Set(ByVal Value As Boolean)
@@ -228,9 +220,7 @@ Public Property FileNamePrefix() As String
     Public Property DateFormat() As String
 
         Get
-            Dim sTemp As String
-            sTemp = sDateFormat
-            Return sTemp
+            Return sDateFormat
 
         End Get
 
@@ -246,9 +236,7 @@ Public Property FileNamePrefix() As String
     Public Property TimeFormat() As String
 
         Get
-            Dim sTemp As String
-            sTemp = sTimeFormat
-            Return sTemp
+            Return sTimeFormat
 
         End Get
 
@@ -291,9 +279,7 @@ Public Property AddUser() As Boolean
     Public Property AddDate() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blAddDate
-            Return bTemp
+            Return blAddDate
         End Get
 
         Set(ByVal Value As Boolean)
@@ -308,9 +294,7 @@ Public Property AddUser() As Boolean
     Public Property AddTime() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blAddTime
-            Return bTemp
+            Return blAddTime
         End Get
 
         Set(ByVal Value As Boolean)
@@ -329,9 +313,7 @@ Public Property AddUser() As Boolean
  Public Property Delimiter() As String
 
         Get
-            Dim sTemp As String
-            sTemp = sDelimiter
-            Return sTemp
+            Return sDelimiter
 
         End Get
 
@@ -347,9 +329,7 @@ Public Property AddUser() As Boolean
     Public Property LineEnd() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blLineEnd
-            Return bTemp
+            Return blLineEnd
         End Get
 
         Set(ByVal Value As Boolean)
@@ -364,9 +344,7 @@ Public Property AddUser() As Boolean
 Public Property SendRackName() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blSendRackName
-            Return bTemp
+            Return blSendRackName
         End Get
 
         Set(ByVal Value As Boolean)
@@ -381,9 +359,7 @@ Public Property SendRackName() As Boolean
     Public Property SendRackNameLine() As Boolean
 
         Get
-            Dim bTemp As Boolean
-            bTemp = blSendRackNameLine
-            Return bTemp
+            Return blSendRackNameLine
         End Get
 
         Set(ByVal Value As Boolean)
@@ -419,8 +395,8 @@ Public Property SendRackName() As Boolean
 
         Try
 
-            Dim Info As DirectoryInfo = New DirectoryInfo(sDirectory)
-            If Info.Exists = False Then
+            Dim oDirectory As DirectoryInfo = New DirectoryInfo(sDirectory)
+            If oDirectory.Exists = False Then
                 ' StreamWriter cannot create a file in a folder that does not exist.
                 CreateFolder(sDirectory)
             End If
@@ -450,16 +426,16 @@ Public Property SendRackName() As Boolean
 
             End Select
 
-            Dim s As String = sFileNamePrefix & sFile
+            Dim sOutFileName As String = sFileNamePrefix & sFile
             ' Windows file names cannot contain ':', which the time formats such as "HH:mm:ss"
             ' produce. For example, 14:05:09 becomes "140509". Only the file part is stripped, so
             ' a drive colon in sDirectory is kept.
-            s = s.Replace(":", String.Empty)
+            sOutFileName = sOutFileName.Replace(":", String.Empty)
 
             ' This stops a fixed name "Results.csv" becoming "Results.csv.csv". The test is
             ' case-sensitive, so "Results.CSV" still gets ".csv" appended.
-            If s.EndsWith(sExtension) = False Then
-                s = s + sExtension
+            If sOutFileName.EndsWith(sExtension) = False Then
+                sOutFileName = sOutFileName + sExtension
             End If
 
             Dim sFullPath As String
@@ -468,16 +444,16 @@ Public Property SendRackName() As Boolean
             If sFullPath.EndsWith("\") = False Then
                 sFullPath = sFullPath + "\"
             End If
-            sFullPath = sFullPath + s
+            sFullPath = sFullPath + sOutFileName
 
             ' An existing file of the same name is replaced, never appended to. If the delete
             ' fails, the message is shown and nothing is written.
-            Dim File As FileInfo = New FileInfo(sFullPath)
+            Dim oFile As FileInfo = New FileInfo(sFullPath)
             Try
-                If (File.Exists = True) Then
-                    File.Delete()
+                If (oFile.Exists = True) Then
+                    oFile.Delete()
                 End If
-                File = Nothing
+                oFile = Nothing
             Catch ex As Exception
                 Trace.TraceError(MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
                 MessageBox.Show(ex.Message)
@@ -668,10 +644,10 @@ Public Property SendRackName() As Boolean
             SW = Nothing
             GC.Collect()
 
-            Dim Thread As Thread
-            Thread = Thread.CurrentThread
-            Thread.Abort()
-            Thread = Nothing
+            Dim oThread As Thread
+            oThread = Thread.CurrentThread
+            oThread.Abort()
+            oThread = Nothing
 
             GC.Collect()
 

@@ -145,16 +145,14 @@ Inherits StringConverter
     ''' Uses a fixed "dd MM yyyy" pattern for the header and ignores sDateFormat.
     ''' </summary>
     Private Function GetDate() As String
-        Dim sDate As String = Now.ToString("dd MM yyyy")
-        Return sDate
+        Return Now.ToString("dd MM yyyy")
     End Function
 
     ''' <summary>
     ''' Uses a 12-hour clock with an AM/PM designator.
     ''' </summary>
     Private Function GetTime() As String
-        Dim sTime As String = Now.ToString("hh:mm:ss tt")
-        Return sTime
+        Return Now.ToString("hh:mm:ss tt")
     End Function
 
     ''' <summary>
@@ -163,8 +161,8 @@ Inherits StringConverter
     ''' failed delete also shows a message box.
     ''' </summary>
     Public Sub SendRack()
-        Dim tu As Integer
-        Dim tv As Integer
+        Dim iCol As Integer
+        Dim iRow As Integer
         Dim dirInfo As DirectoryInfo
         Try
             dirInfo = New DirectoryInfo(sDirectory)
@@ -213,63 +211,63 @@ Inherits StringConverter
             Dim sTubeID As String
             Dim iColumns As Integer
             Dim iRows As Integer
-            tu = 0
-            tv = 0
+            iCol = 0
+            iRow = 0
             ' GetUpperBound returns the last index, not the count. A 12 x 8 rack gives iColumns =
             ' 11 and iRows = 7, so the inclusive loops below cover every cell.
             iColumns = sRackData.GetUpperBound(0)
             iRows = sRackData.GetUpperBound(1)
             If sOrderByColumn = "Row" Then
-                For tv = 0 To iRows
-                    For tu = 0 To iColumns
+                For iRow = 0 To iRows
+                    For iCol = 0 To iColumns
                         sData = "  "
                         ' Row 0 becomes "A" and row 7 becomes "H". The column number is
-                        ' zero-padded to two digits, so tu = 8 gives "09" and tu = 9 gives "10". A
+                        ' zero-padded to two digits, so iCol = 8 gives "09" and iCol = 9 gives "10". A
                         ' full line looks like "  A01;<tab>code".
-                        sTubeID = Chr(tv + 65)
-                        If tu < 9 Then
+                        sTubeID = Chr(iRow + 65)
+                        If iCol < 9 Then
                             sTubeID = sTubeID & "0"
                         End If
-                        sTubeID = sTubeID & (tu + 1).ToString
+                        sTubeID = sTubeID & (iCol + 1).ToString
                         sData = sData & sTubeID
                         sData = sData & sDelimiter.Substring(0, 1)
                         sData = sData & vbTab
-                        ' iRows - tv reverses the second index, so label A reads the last row of
+                        ' iRows - iRow reverses the second index, so label A reads the last row of
                         ' the array.
-                        sData = sData & sRackData(tu, iRows - tv)
-                        If sRackData(tu, iRows - tv) <> "Empty" Then writer.WriteLine(sData)
+                        sData = sData & sRackData(iCol, iRows - iRow)
+                        If sRackData(iCol, iRows - iRow) <> "Empty" Then writer.WriteLine(sData)
                     Next
                 Next
             ElseIf sOrderByColumn = "Column" Then
                 ' Walks every row of column 1 before moving to column 2. The labels match the
                 ' row-ordered layout.
-                For tu = 0 To iColumns
-                    For tv = 0 To iRows
+                For iCol = 0 To iColumns
+                    For iRow = 0 To iRows
                         sData = "  "
-                        sTubeID = Chr(tv + 65)
-                        If tu < 9 Then
+                        sTubeID = Chr(iRow + 65)
+                        If iCol < 9 Then
                             sTubeID = sTubeID & "0"
                         End If
-                        sTubeID = sTubeID & (tu + 1).ToString
+                        sTubeID = sTubeID & (iCol + 1).ToString
                         sData = sData & sTubeID
                         sData = sData & sDelimiter.Substring(0, 1)
                         sData = sData & vbTab
-                        sData = sData & sRackData(tu, iRows - tv)
-                        If sRackData(tu, iRows - tv) <> "Empty" Then writer.WriteLine(sData)
+                        sData = sData & sRackData(iCol, iRows - iRow)
+                        If sRackData(iCol, iRows - iRow) <> "Empty" Then writer.WriteLine(sData)
                     Next
                 Next
             Else 'Order by 'Results Only'
                 ' Writes one line per row, containing only the codes joined by the delimiter, with
                 ' no position labels.
-                For tv = 0 To iRows
+                For iRow = 0 To iRows
                     sData = String.Empty
-                    For tu = 0 To iColumns
-                        sData = sData & sRackData(tu, iRows - tv)
+                    For iCol = 0 To iColumns
+                        sData = sData & sRackData(iCol, iRows - iRow)
                         sData = sData & sDelimiter.Substring(0, 1)
                     Next
                     ' Drops the trailing delimiter, so 12 columns give 12 codes and 11 delimiters.
                     sData = sData.Remove(sData.Length - 1, 1)
-                    If sRackData(iColumns, iRows - tv) <> "Empty" Then writer.WriteLine(sData)
+                    If sRackData(iColumns, iRows - iRow) <> "Empty" Then writer.WriteLine(sData)
                 Next
             End If
             writer.Close()

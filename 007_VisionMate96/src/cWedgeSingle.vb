@@ -211,13 +211,11 @@ Inherits StringConverter
     ''' Uses the configured DateFormat, unlike the fixed header format used by the rack export.
     ''' </summary>
     Private Function GetDate() As String
-        Dim sDate As String = Now.ToString(sDateFormat)
-        Return sDate
+        Return Now.ToString(sDateFormat)
     End Function
 
     Private Function GetTime() As String
-        Dim sTime As String = Now.ToString(sTimeFormat)
-        Return sTime
+        Return Now.ToString(sTimeFormat)
     End Function
 
     Public Overrides Function GetStandardValuesSupported(ByVal context As System.ComponentModel.ITypeDescriptorContext) As Boolean
