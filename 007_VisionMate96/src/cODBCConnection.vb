@@ -442,23 +442,23 @@ Public Class cODBCConnection
     End Sub
 
     Public Function ConnectToDB() As Boolean
-        Dim connection_string As String = Nothing
+        Dim sConnectionString As String = Nothing
         Try
 
-            ' With an empty or unknown connection type, connection_string stays Nothing and the
+            ' With an empty or unknown connection type, sConnectionString stays Nothing and the
             ' Open below fails.
             Select Case sConnectionType
                 Case "SQL Server"
                     ' SQL Server and Oracle use SERVER, while MS Access passes the Database
                     ' property as a file path in DBQ. A DSN connection uses only the DSN name and
                     ' the login.
-                    connection_string = "DRIVER=" & sDriver & ";SERVER=" & sServer & ";UID=" & sLoginName & ";PWD=" & sLoginPassword & ";DATABASE=" & sDatabase & ";"
+                    sConnectionString = "DRIVER=" & sDriver & ";SERVER=" & sServer & ";UID=" & sLoginName & ";PWD=" & sLoginPassword & ";DATABASE=" & sDatabase & ";"
                 Case "MS Access"
-                    connection_string = "Driver=" & sDriver & ";DBQ=" & sDatabase & ";UID=" & sLoginName & ";PWD=" & sLoginPassword
+                    sConnectionString = "Driver=" & sDriver & ";DBQ=" & sDatabase & ";UID=" & sLoginName & ";PWD=" & sLoginPassword
                 Case "Oracle"
-                    connection_string = "DRIVER=" & sDriver & ";SERVER=" & sServer & ";UID=" & sLoginName & ";PWD=" & sLoginPassword
+                    sConnectionString = "DRIVER=" & sDriver & ";SERVER=" & sServer & ";UID=" & sLoginName & ";PWD=" & sLoginPassword
                 Case "DSN"
-                    connection_string = "dsn=" & sDSN & ";uid=" & sLoginName & ";pwd=" & sLoginPassword & ";"
+                    sConnectionString = "dsn=" & sDSN & ";uid=" & sLoginName & ";pwd=" & sLoginPassword & ";"
             End Select
 
         Catch ex As Exception
@@ -468,7 +468,7 @@ Public Class cODBCConnection
         Try
             ' Conn is reused across calls, so it has to be closed here. SendRack closes it in its
             ' Finally block.
-            Conn.ConnectionString = connection_string
+            Conn.ConnectionString = sConnectionString
 
             Conn.Open()
             ' Only a successful Open sets True. Every failure leaves the function at its default
@@ -477,10 +477,10 @@ Public Class cODBCConnection
 
         Catch ex As DataException
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
-            MessageBox.Show(ex.Message & " The connection string is: " & connection_string, "ODBC Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message & " The connection string is: " & sConnectionString, "ODBC Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod.Name & Now.ToString & " Error is: " & ex.ToString)
-            MessageBox.Show(ex.Message & " The connection string is: " & connection_string, "ODBC Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message & " The connection string is: " & sConnectionString, "ODBC Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ConnectToDB = False
         End Try
     End Function
@@ -488,9 +488,9 @@ Public Class cODBCConnection
     Public Sub SendRack()
         Try
 
-            Dim sSQLString, sValueString, sColumnString, sRowString, sTempString As String
+            Dim sSQLString, sColumnString, sValueString, sRowString, sTempString As String
             Dim iHighRow, iHighCol, iRow, iCol, iScanNum As Integer
-            Dim Command As OdbcCommand
+            Dim oCommand As OdbcCommand
 
 
             Select Case sRecordType
@@ -503,42 +503,42 @@ Public Class cODBCConnection
                         ClearResults()
                     End If
 
-                    ' sValueString holds the column-name list and sColumnString holds the values
+                    ' sColumnString holds the column-name list and sValueString holds the values
                     ' that start with ") VALUES (". The fixed fields are built once here and
                     ' reused for every tube. All tubes of one call therefore share the same date
                     ' and time.
-                    sValueString = "INSERT INTO " & sTable & " ("
-                    sColumnString = ") VALUES ("
+                    sColumnString = "INSERT INTO " & sTable & " ("
+                    sValueString = ") VALUES ("
                     ' An empty date or time field name leaves that column out entirely.
                     If sDateField.Length > 0 Then
-                        sValueString &= sDateField & ","
+                        sColumnString &= sDateField & ","
                         ' In a custom format "/" and ":" are replaced by the current culture's
                         ' date and time separators, so the stored text depends on the regional
                         ' settings.
-                        sColumnString &= "'" & Now.ToString(sDateFormat) & "',"
+                        sValueString &= "'" & Now.ToString(sDateFormat) & "',"
                     End If
                     If sTimeField.Length > 0 Then
-                        sValueString &= sTimeField & ","
-                        sColumnString &= "'" & Now.ToString(sTimeFormat) & "',"
+                        sColumnString &= sTimeField & ","
+                        sValueString &= "'" & Now.ToString(sTimeFormat) & "',"
                     End If
                     If blUserColumn1Enabled Then
-                        sValueString &= sUserColumn1Field & ","
-                        sColumnString &= "'" & EscapeSql(sUserColumn1Value) & "',"
+                        sColumnString &= sUserColumn1Field & ","
+                        sValueString &= "'" & EscapeSql(sUserColumn1Value) & "',"
                     End If
                     If blUserColumn2Enabled Then
-                        sValueString &= sUserColumn2Field & ","
-                        sColumnString &= "'" & EscapeSql(sUserColumn2Value) & "',"
+                        sColumnString &= sUserColumn2Field & ","
+                        sValueString &= "'" & EscapeSql(sUserColumn2Value) & "',"
                     End If
                     ' In the Tube case the rack ID is written whenever the field name is set, even
                     ' if no rack ID was given. An unset rack ID becomes '' through EscapeSql.
                     If sRackIDField <> "" Then
-                        sValueString &= sRackIDField & ","
-                        sColumnString &= "'" & EscapeSql(sRackID) & "',"
+                        sColumnString &= sRackIDField & ","
+                        sValueString &= "'" & EscapeSql(sRackID) & "',"
                     End If
 
                     iScanNum = 0
-                    Command = New OdbcCommand
-                    Command.Connection = Conn
+                    oCommand = New OdbcCommand
+                    oCommand.Connection = Conn
 
                     ' The first dimension of sRackData is the column and the second is the row.
                     ' RackData must be set before SendRack; otherwise the error is caught below
@@ -581,10 +581,10 @@ Public Class cODBCConnection
                             sRowString = sRowString.Substring(0, sRowString.Length - 1)
                             sTempString = sTempString.Substring(0, sTempString.Length - 1) & ")"
 
-                            sSQLString = sValueString & sRowString & sColumnString & sTempString
+                            sSQLString = sColumnString & sRowString & sValueString & sTempString
 
-                            Command.CommandText = sSQLString
-                            Command.ExecuteNonQuery()
+                            oCommand.CommandText = sSQLString
+                            oCommand.ExecuteNonQuery()
                         Next
                     Next
 
@@ -592,29 +592,29 @@ Public Class cODBCConnection
                 ' itself a column name, so an 8 x 12 rack needs 96 such columns in the table.
                 Case "Rack"
 
-                    sValueString = "INSERT INTO " & sTable & " ("
-                    sColumnString = ") VALUES ("
+                    sColumnString = "INSERT INTO " & sTable & " ("
+                    sValueString = ") VALUES ("
                     If sDateField.Length > 0 Then
-                        sValueString &= sDateField & ","
-                        sColumnString &= "'" & Now.ToString(sDateFormat) & "',"
+                        sColumnString &= sDateField & ","
+                        sValueString &= "'" & Now.ToString(sDateFormat) & "',"
                     End If
                     If sTimeField.Length > 0 Then
-                        sValueString &= sTimeField & ","
-                        sColumnString &= "'" & Now.ToString(sTimeFormat) & "',"
+                        sColumnString &= sTimeField & ","
+                        sValueString &= "'" & Now.ToString(sTimeFormat) & "',"
                     End If
                     If blUserColumn1Enabled Then
-                        sValueString &= sUserColumn1Field & ","
-                        sColumnString &= "'" & EscapeSql(sUserColumn1Value) & "',"
+                        sColumnString &= sUserColumn1Field & ","
+                        sValueString &= "'" & EscapeSql(sUserColumn1Value) & "',"
                     End If
                     If blUserColumn2Enabled Then
-                        sValueString &= sUserColumn2Field & ","
-                        sColumnString &= "'" & EscapeSql(sUserColumn2Value) & "',"
+                        sColumnString &= sUserColumn2Field & ","
+                        sValueString &= "'" & EscapeSql(sUserColumn2Value) & "',"
                     End If
                     ' Here the rack ID column is added only when a rack ID value is present. In
                     ' the Tube case it depends on the field name being non-empty.
                     If sRackID <> "" Then
-                        sValueString &= sRackIDField & ","
-                        sColumnString &= "'" & EscapeSql(sRackID) & "',"
+                        sColumnString &= sRackIDField & ","
+                        sValueString &= "'" & EscapeSql(sRackID) & "',"
                     End If
 
                     iHighCol = sRackData.GetUpperBound(0)
@@ -635,7 +635,7 @@ Public Class cODBCConnection
                         Next
                     Next
                     sRowString = sRowString.Substring(0, sRowString.Length - 1)
-                    sValueString = sValueString & sRowString
+                    sColumnString = sColumnString & sRowString
 
                     For iCol = 0 To iHighCol
                         For iRow = 0 To iHighRow
@@ -645,14 +645,14 @@ Public Class cODBCConnection
                         Next
                     Next
                     sTempString = sTempString.Substring(0, sTempString.Length - 1)
-                    sColumnString = sColumnString & sTempString & ")"
+                    sValueString = sValueString & sTempString & ")"
 
-                    sSQLString = sValueString & sColumnString
+                    sSQLString = sColumnString & sValueString
 
-                    Command = New OdbcCommand
-                    Command.Connection = Conn
-                    Command.CommandText = sSQLString
-                    Command.ExecuteNonQuery()
+                    oCommand = New OdbcCommand
+                    oCommand.Connection = Conn
+                    oCommand.CommandText = sSQLString
+                    oCommand.ExecuteNonQuery()
             End Select
 
         Catch ex As OdbcException
@@ -676,14 +676,14 @@ Public Class cODBCConnection
     End Sub
 
     Private Sub ClearResults()
-        Dim Command As OdbcCommand
+        Dim oCommand As OdbcCommand
         Dim sSQLString As String
         ' The table name is fixed here and does not follow the Table property.
         sSQLString = "Delete * FROM Results"
-        Command = New OdbcCommand
-        Command.Connection = Conn
-        Command.CommandText = sSQLString
-        Command.ExecuteNonQuery()
+        oCommand = New OdbcCommand
+        oCommand.Connection = Conn
+        oCommand.CommandText = sSQLString
+        oCommand.ExecuteNonQuery()
     End Sub
 
     Private Function EscapeSql(ByVal sValue As String) As String
