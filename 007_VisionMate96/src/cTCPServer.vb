@@ -61,15 +61,15 @@ Public Class cTCPServer
     'Used to push data up after every run.
     Public Sub SendHWStatus()
         Try
-            Dim sRespone As String
-            sRespone = String.Empty
+            Dim sResponse As String
+            sResponse = String.Empty
             ' With echo on, the command text goes ahead of the data and is counted in the length
             ' character that SendData adds.
             If oTCPSettings.EchoCommands Then
-                sRespone = oTCPSettings.cmdGetHWStatus
+                sResponse = oTCPSettings.cmdGetHWStatus
             End If
 
-            SendData(sRespone & oStatus.GetHWStatus)
+            SendData(sResponse & oStatus.GetHWStatus)
 
 
         Catch exp As Exception

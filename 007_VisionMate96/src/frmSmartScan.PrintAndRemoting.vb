@@ -476,9 +476,9 @@ Partial Public Class frmSmartScan
         Else
             Try
 
-                Dim blItHasArivedFuckReflection As Boolean
+                Dim blHandled As Boolean
                 Dim Value As String
-                blItHasArivedFuckReflection = True
+                blHandled = True
                 Select Case sRemoteMessage
                     Case "Read"
                         blRemotingStart = True
@@ -488,9 +488,9 @@ Partial Public Class frmSmartScan
                         blRemotingShutdown = True
                     Case "Disconnect"
                     Case Else
-                        blItHasArivedFuckReflection = False
+                        blHandled = False
                 End Select
-                If Not blItHasArivedFuckReflection Then
+                If Not blHandled Then
                     Value = String.Empty
                     If sRemoteMessage.StartsWith("BeepOnReadComplete") Then
                         Value = sRemoteMessage.Replace("BeepOnReadComplete", String.Empty)

@@ -24,9 +24,9 @@ Partial Public Class frmSplash
                 ' AutoFlush writes each trace line to the file straight away, without an explicit
                 ' flush.
                 Trace.AutoFlush = True
-                Dim FileStream As New TextWriterTraceListener(VisionMate_96.Module1.sTraceFolder & "\" & Now.ToString("yyyyMMddHHmmss") & ".txt")
+                Dim oTraceListener As New TextWriterTraceListener(VisionMate_96.Module1.sTraceFolder & "\" & Now.ToString("yyyyMMddHHmmss") & ".txt")
                 'Add a listener.
-                Trace.Listeners.Add(FileStream)
+                Trace.Listeners.Add(oTraceListener)
                 'Write some trace output.
                 Trace.TraceInformation("Tracing started " & Now.ToString)
             End If
