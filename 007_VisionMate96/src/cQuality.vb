@@ -219,7 +219,7 @@ Public Class cQuality
     ''' Each failing code is put back at every rack position holding the same string, so a
     ''' duplicated code is marked at all of its positions. Positions that did not fail stay Nothing.
     ''' </summary>
-    Private Function BuildReturnArray(ByVal aArray() As Object) As String(,)
+    Private Function BuildReturnArray(ByVal aArray() As String) As String(,)
         Try
             Dim newTubes(iTubesX, iTubesY) As String
             Dim x As Integer = 0
@@ -273,7 +273,7 @@ Public Class cQuality
 #Region "Prefix Check Subs and Functions"
     Private Sub CheckPrefix()
         Try
-            Dim badPrefixes As Object = CheckCodePrefix(aTubes)
+            Dim badPrefixes As String() = CheckCodePrefix(aTubes)
             ' When no code fails, retPrefixErrors keeps whatever it held before.
             If badPrefixes.Length > 0 Then
                 retPrefixErrors = BuildReturnArray(badPrefixes)
@@ -292,7 +292,7 @@ Public Class cQuality
     ''' any code not starting with sPrefix. An empty prefix matches every code, so only those two
     ''' texts are flagged then.
     ''' </summary>
-    Private Function IsCorrectPrefix(ByVal value As String) As Boolean
+    Private Function IsWrongPrefix(ByVal value As String) As Boolean
         Try
             If value = sNoReadText Then Return True
             If value = sNoTubeText Then Return True
@@ -302,14 +302,14 @@ Public Class cQuality
         End Try
     End Function
     Private Function CheckCodePrefix(ByVal values() As String) As String()
-        Return Array.FindAll(values, AddressOf IsCorrectPrefix)
+        Return Array.FindAll(values, AddressOf IsWrongPrefix)
     End Function
 #End Region
 
 #Region "Length Check Subs and Functions"
     Private Sub CheckLength()
         Try
-            Dim badCodes As Object = CheckCodeLength(aTubes)
+            Dim badCodes As String() = CheckCodeLength(aTubes)
             If badCodes.Length > 0 Then
                 retLengthErrors = BuildReturnArray(badCodes)
                 RaiseEvent LengthCheckResult(False)
@@ -321,7 +321,7 @@ Public Class cQuality
         End Try
     End Sub
 
-    Private Function IsCorrectLength(ByVal value As String) As Boolean
+    Private Function IsWrongLength(ByVal value As String) As Boolean
         Dim blResult As Boolean = False
         If value = sNoReadText Then blResult = True
         If value = sNoTubeText Then blResult = True
@@ -331,7 +331,7 @@ Public Class cQuality
         Return blResult
     End Function
     Private Function CheckCodeLength(ByVal values() As String) As String()
-        Return Array.FindAll(values, AddressOf IsCorrectLength)
+        Return Array.FindAll(values, AddressOf IsWrongLength)
     End Function
 #End Region
 
@@ -341,7 +341,7 @@ Public Class cQuality
     ''' retMaskErrors is replaced only when something fails.
     ''' </summary>
     Private Sub CheckMask()
-        Dim badMasks As Object = CheckCodeMask(aTubes)
+        Dim badMasks As String() = CheckCodeMask(aTubes)
         If badMasks.Length > 0 Then
             retMaskErrors = BuildReturnArray(badMasks)
             RaiseEvent MaskCheckResult(False)
@@ -355,7 +355,7 @@ Public Class cQuality
     ''' 97 to 122, 'N' accepts 48 to 57 (0 to 9), and '?' accepts anything. Any other mask character
     ''' also accepts anything.
     ''' </summary>
-    Private Function IsCorrectMask(ByVal Value As String) As Boolean
+    Private Function IsWrongMask(ByVal Value As String) As Boolean
         Dim blResult As Boolean = False
         Dim CharToCheck As Char
         Dim MaskChar As Char = Nothing
@@ -401,7 +401,7 @@ Public Class cQuality
     End Function
 
     Private Function CheckCodeMask(ByVal values() As String) As String()
-        Return Array.FindAll(values, AddressOf IsCorrectMask)
+        Return Array.FindAll(values, AddressOf IsWrongMask)
     End Function
 #End Region
 
