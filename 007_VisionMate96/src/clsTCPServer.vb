@@ -20,7 +20,7 @@ Public Class TCPCommands
     Private sGetCurrentProduct As String = "C"
     Private sGetValidProducts As String = "V"
     Private sLastErrorMessage As String = "E"
-    Private sLastStatus As Object = "L"
+    Private sLastStatus As String = "L"
     Private sGetRackID As String = "B"
     Private sSetRackID As String = "I"
     Private sGetRackOrientation As String = "O"
@@ -325,9 +325,7 @@ Public Class TCPCommands
     <DisplayName("Get Scanner Status"), Description("Command to request the scanner status to be returned"), Category("Command Set")> _
     Public Property cmdGetStatus() As String
         Get
-            ' sLastStatus is declared as Object. The setter only ever stores a String, so CStr
-            ' here returns it unchanged.
-            Return CStr(sLastStatus)
+            Return sLastStatus
         End Get
         Set(ByVal Value As String)
             If Value.Length > 1 Then

@@ -429,8 +429,8 @@ Partial Public Class frmSmartScan
                         LoadRack()
                     End If
 
-                    Dim res As Object = ResetDecoder()
-                    res = StartScan()
+                    ResetDecoder()
+                    StartScan()
                 End If
             End If
 
@@ -574,8 +574,8 @@ Partial Public Class frmSmartScan
                 LoadRack()
             End If
 
-            Dim res As Object = ResetDecoder()
-            res = StartScan()
+            ResetDecoder()
+            StartScan()
 
 
         Catch ex As Exception
