@@ -92,9 +92,9 @@ Public Class cMainSettings
     ' Main App Settings
     Public Function SaveAppSettings() As Boolean
         Dim writer As System.IO.StreamWriter = Nothing
-        Dim ap As System.Xml.Serialization.XmlSerializer = Nothing
+        Dim oSerializer As System.Xml.Serialization.XmlSerializer = Nothing
         Try
-            ap = New System.Xml.Serialization.XmlSerializer(GetType(cMainSettings))
+            oSerializer = New System.Xml.Serialization.XmlSerializer(GetType(cMainSettings))
             ' Check Settings Directory is OK
             Dim onFolder As New IO.DirectoryInfo(sConfigFolder)
             If onFolder.Exists = False Then
@@ -104,7 +104,7 @@ Public Class cMainSettings
             writer = New IO.StreamWriter(sConfigFolder & "\MainSettings.config", False)
             ' Every public field is written, including ones that LoadAppSettings does not copy
             ' back.
-            ap.Serialize(writer, Me)
+            oSerializer.Serialize(writer, Me)
             SaveAppSettings = True
 
         Catch ex As Exception
@@ -118,7 +118,7 @@ Public Class cMainSettings
                 writer.Close()
             End If
             writer = Nothing
-            ap = Nothing
+            oSerializer = Nothing
         End Try
     End Function
 

@@ -210,20 +210,20 @@ Partial Public Class frmSmartScan
 
     Private Function GetRemoting2DData() As String(,)
         Try
-            Dim xnew As Integer = oRackDef.NumOfColumns
-            Dim ynew As Integer = oRackDef.NumOfRows
-            Dim xx As Integer = 0
-            Dim yy As Integer = 0
+            Dim iCols As Integer = oRackDef.NumOfColumns
+            Dim iRows As Integer = oRackDef.NumOfRows
+            Dim iCol As Integer = 0
+            Dim iRow As Integer = 0
 
-            Dim aRackBack(xnew - 1, ynew - 1) As String
+            Dim aRackBack(iCols - 1, iRows - 1) As String
 
-            For xx = 0 To xnew - 1
-                For yy = 0 To ynew - 1
+            For iCol = 0 To iCols - 1
+                For iRow = 0 To iRows - 1
                     ' Rows are flipped while columns keep their order. Example with 8 rows:
                     ' aRackBack(x, 0) = aRack(x, 7) and aRackBack(x, 7) = aRack(x, 0). If aRack is
                     ' smaller than NumOfColumns x NumOfRows, the exception makes this return
                     ' Nothing.
-                    aRackBack(xx, yy) = aRack(xx, ynew - 1 - yy)
+                    aRackBack(iCol, iRow) = aRack(iCol, iRows - 1 - iRow)
                 Next
             Next
 
@@ -239,21 +239,21 @@ Partial Public Class frmSmartScan
         Try
             Dim aRackBack(oRackDef.NumOfCodes - 1) As String
 
-            Dim xBad As Integer = oRackDef.NumOfColumns - 1
-            Dim yBad As Integer = oRackDef.NumOfRows - 1
-            Dim xx As Integer = 0
-            Dim yy As Integer = 0
-            Dim zz As Integer = 0
+            Dim iLastCol As Integer = oRackDef.NumOfColumns - 1
+            Dim iLastRow As Integer = oRackDef.NumOfRows - 1
+            Dim iCol As Integer = 0
+            Dim iRow As Integer = 0
+            Dim iIndex As Integer = 0
 
-            For xx = 0 To xBad
+            For iCol = 0 To iLastCol
 
-                For yy = 0 To yBad
+                For iRow = 0 To iLastRow
                     ' Column-major with rows reversed. Example for 12 x 8: index 0 = aRack(0, 7),
                     ' index 7 = aRack(0, 0), index 8 = aRack(1, 7). NumOfCodes must be at least
                     ' columns x rows, otherwise the error is returned as Nothing without being
                     ' traced.
-                    aRackBack(zz) = aRack(xx, yBad - yy)
-                    zz += 1
+                    aRackBack(iIndex) = aRack(iCol, iLastRow - iRow)
+                    iIndex += 1
                 Next
 
             Next
