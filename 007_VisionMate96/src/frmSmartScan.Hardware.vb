@@ -193,10 +193,10 @@ Partial Public Class frmSmartScan
         Catch ex As Exception
             Trace.TraceError(MethodBase.GetCurrentMethod.Name & Now.ToString & " " & "Error is: " & ex.ToString)
             blhardwarecheckfailed = True
-            Dim blNotPresent(1) As Boolean
-            blNotPresent(0) = False
-            blNotPresent(1) = False
-            Return blNotPresent
+            Dim falseblHardwarePresent(1) As Boolean
+            falseblHardwarePresent(0) = False
+            falseblHardwarePresent(1) = False
+            Return falseblHardwarePresent
         End Try
 
     End Function
