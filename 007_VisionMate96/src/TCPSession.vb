@@ -351,12 +351,12 @@ Public Class TCPSession
     End Sub
 
     Public Sub sendResponse(ByVal sResponse As String)
-        Dim sRes() As Byte
+        Dim aBytes() As Byte
         Try
             ' Encoding.Default is the system ANSI code page, while received bytes are decoded as
             ' ASCII. No terminator is appended, so the caller must include any carriage return.
-            sRes = Encoding.Default.GetBytes(sResponse)
-            clientSocket.Send(sRes, 0, sRes.Length, SocketFlags.None)
+            aBytes = Encoding.Default.GetBytes(sResponse)
+            clientSocket.Send(aBytes, 0, aBytes.Length, SocketFlags.None)
         Catch ex As Exception
             Trace.TraceError(System.Reflection.MethodBase.GetCurrentMethod().Name & Now.ToString & " Error is: " & ex.ToString)
             ' After a failed send the socket is closed, so later sends fail until a new client
