@@ -11,7 +11,7 @@ Partial Public Class frmSmartScan
     ''' in its own Try so that one failure does not skip the releases after it. Most settings
     ''' objects are released whether or not they were saved.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmSmartScan_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Dim ex As Exception
 
 

@@ -48,7 +48,7 @@ Partial Public Class frmSmartScan
         ReDim LinePen(1)
 
         AddHandler Me.Load, AddressOf LoadOnce
-        AddHandler Me.FormClosing, AddressOf Form1_FormClosing
+        AddHandler Me.FormClosing, AddressOf frmSmartScan_FormClosing
         AddHandler Me.GraphLoaded, AddressOf Me_Loaded
         ' Mono fails to remove a tab page that holds the focus (it moves the focus through the tab
         ' control, which still counts the removed page): the page's focus is dropped first.
@@ -62,12 +62,12 @@ Partial Public Class frmSmartScan
     End Sub
 
     ''' <summary>
-    ''' Form1_Load, once: Mono raises Load again when the window is re-created, as it is when the
+    ''' frmSmartScan_Load, once: Mono raises Load again when the window is re-created, as it is when the
     ''' program starts minimized and leaves the taskbar.
     ''' </summary>
     Private Sub LoadOnce(ByVal sender As Object, ByVal e As EventArgs)
         RemoveHandler Me.Load, AddressOf LoadOnce
-        Form1_Load(sender, e)
+        frmSmartScan_Load(sender, e)
     End Sub
 
 #Region "Camera graphs"

@@ -19,7 +19,7 @@ Partial Public Class frmSmartScan
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmSmartScan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             Try
                 GetGlobalSettingsOption()
@@ -102,7 +102,7 @@ Partial Public Class frmSmartScan
                 ' is lower than the same part of the running assembly. The parts are compared one
                 ' by one, not as a single ordered version.
                 If oUpgradeInfo.Major < oVers.Major Or oUpgradeInfo.Minor < oVers.Minor Or oUpgradeInfo.MajorRevision < oVers.MajorRevision Or oUpgradeInfo.MinorRevision < oVers.MinorRevision Then
-                    Dim bl As Boolean = DeleteROIConfigFiles()
+                    DeleteROIConfigFiles()
                 End If
             End If
 
@@ -319,7 +319,7 @@ Partial Public Class frmSmartScan
                     While Not blOk
                         oLogin.blCancel = False
                         oLogin.ShowDialog()
-                        ' Cancel closes the main form and returns False. Form1_Load then exits
+                        ' Cancel closes the main form and returns False. frmSmartScan_Load then exits
                         ' before any settings are loaded.
                         If oLogin.blCancel Then
                             oLogin.Close()

@@ -75,7 +75,7 @@ Public Class frmSoloData
 
         End Try
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSoloData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
         
         Catch ex As Exception

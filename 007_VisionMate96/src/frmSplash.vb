@@ -35,7 +35,7 @@ Partial Public Class frmSplash
             Trace.TraceError(Reflection.MethodBase.GetCurrentMethod.ToString & " Error is: " & ex.ToString)
         End Try
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSplash_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' This runs before the folders are created, so it creates the trace folder itself.
             EnableTrace()
